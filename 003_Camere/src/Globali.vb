@@ -1,0 +1,3 @@
+Public Class Globali
+
+End Class

@@ -1,0 +1,7 @@
+<System.Serializable()> Public Delegate Sub PanelNotifyDelegate(ByVal e As PanelNotifyEventArgs)
+<System.Serializable()> Public Delegate Sub UpdateDelegate(ByVal e As UpdateRCEventArgs)
+<System.Serializable()> Public Delegate Sub DebugDelegate(ByVal e As DebugRCEventArgs)
+<System.Serializable()> Public Delegate Sub LogErrDelegate(ByVal e As LogErrEventArgs)
+<System.Serializable()> Public Delegate Sub StatoCamereDelegate(ByVal e As StatoCamereEventArgs)
+<System.Serializable()> Public Delegate Sub MessageReceivedDel(ByVal message As MessageStruct)
+<System.Serializable()> Public Delegate Sub OnMessageDelegate(ByVal msg As MessageStruct)

@@ -1,0 +1,96 @@
+Imports System.Threading
+Imports Microsoft.SqlServer.Management.Smo
+
+Public Class Backup
+    Public Shared Event BackupConcluso(ByVal e As BackupEventArgs)
+    Public Shared Event BackupProgress(ByVal e As PercentCompleteEventArgs)
+    Public Shared Event RipristinoConcluso(ByVal e As BackupEventArgs)
+    Public Shared Event RipristinoProgress(ByVal e As PercentCompleteEventArgs)
+    Public Enum StatoBackup
+        nop
+        nobackup
+        successo
+        errore
+        avviato
+    End Enum
+    Public Shared Sub CreateBackup()
+        RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.avviato, "Backup avviato...", Nothing))
+
+        Dim codice As String = String.Empty
+
+        If IsAutenticato() Then
+            codice = Utente.Codice
+        End If
+        AccDatiHTTP.InvioComando("bck=1", codice)
+    End Sub
+
+    Private Shared Sub CreateBackupTh()
+        Try
+
+        Catch ex As Exception
+            ShowInLog("BACKUP", "BACKUP FALLITO!", "Sistema", "Recordia", False)
+            RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.errore, "BACKUP FALLITO: Si è verificato un errore!", ex))
+        End Try
+    End Sub
+    Private Shared Sub ProgressEventHandler(ByVal sender As Object, ByVal e As Microsoft.SqlServer.Management.Smo.PercentCompleteEventArgs)
+        RaiseEvent BackupProgress(New PercentCompleteEventArgs(e.Percent, e.Error))
+    End Sub
+
+
+    Public Shared Sub RestoreBackup(ByVal rip As String)
+        Dim th As New Thread(AddressOf RestoreBackupSync)
+        th.IsBackground = True
+        th.Start(rip)
+    End Sub
+    Public Shared Sub RestoreBackupSync(ByVal rip As String)
+        Try
+
+        Catch ex As Exception
+            ShowInLog("RIPRISTINO BACKUP", "RIPRISTINO BACKUP FALLITO: " & rip, "Sistema", "Recordia", False)
+            ShowInLog("RIPRISTINO BACKUP", ex, "Sistema", "Recordia")
+            RaiseEvent RipristinoConcluso(New BackupEventArgs(StatoBackup.errore, "RIPRISTINO BACKUP FALLITO: Si è verificato un errore!", ex))
+        End Try
+    End Sub
+    Private Shared Sub ProgressEventHandlerR(ByVal sender As Object, ByVal e As Microsoft.SqlServer.Management.Smo.PercentCompleteEventArgs)
+        RaiseEvent RipristinoProgress(New PercentCompleteEventArgs(e.Percent, e.Error))
+    End Sub
+
+
+    Public Shared Sub FireRipristinoConcluso(ByVal e As BackupEventArgs)
+        Try
+            RaiseEvent RipristinoConcluso(e)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Public Shared Sub FireClientBackupEvent(ByVal stato As Byte())
+        Try
+            'stato(0)=1 nobackup, stato(0)=2 successo, stato(0)=3 errore, stato(0)=4 avviato
+            'stato(1)=progress del backup/restore
+            If stato IsNot Nothing Then
+                For I As Integer = 0 To stato.Length - 1
+                    If stato(I) > 0 Then
+                        Select Case I
+                            Case 0
+                                Select Case stato(I)
+                                    Case 4
+                                        RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.avviato, "Backup avviato...", New Exception("noclient")))
+                                    Case 3
+                                        RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.errore, "BACKUP FALLITO: Si è verificato un errore!", New Exception("noclient")))
+                                    Case 1
+                                        RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.nobackup, "Percorso di backup non definito", New Exception("noclient")))
+                                    Case 2
+                                        RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.successo, "Backup concluso con successo", New Exception("noclient")))
+                                End Select
+                            Case 1
+                                RaiseEvent BackupProgress(New PercentCompleteEventArgs(stato(I), Nothing))
+                        End Select
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,24 @@
+Public Class TransparentDBControl
+    Inherits Dalvidor.SorgenteVideo.DoubleBufferControl
+
+    ''' <summary>
+    ''' Opaque skips the base background fill, and double buffering is off because a buffer would
+    ''' cover what lies behind.
+    ''' </summary>
+    Sub New()
+        Me.SetStyle(ControlStyles.Opaque, True)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, False)
+    End Sub
+
+    Protected Overrides ReadOnly Property CreateParams() As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            ' turn on WS_EX_TRANSPARENT
+            cp.ExStyle = cp.ExStyle Or &H20
+            Return cp
+        End Get
+    End Property
+
+    Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
+    End Sub
+End Class
