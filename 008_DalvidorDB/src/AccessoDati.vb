@@ -32,7 +32,7 @@ Public Class AccessoDati
             If System.Configuration.ConfigurationManager.ConnectionStrings.Count > 0 AndAlso System.Configuration.ConfigurationManager.ConnectionStrings("DataFileName") IsNot Nothing Then
                 cs = System.Configuration.ConfigurationManager.ConnectionStrings("DataFileName").ConnectionString
             Else
-                cs = Imposta("ConnectionString")
+                cs = Imposta.Item("ConnectionString")
             End If
         End If
     End Sub

@@ -13,7 +13,7 @@ Public Class AccessoDatiLoc
             If System.Configuration.ConfigurationManager.ConnectionStrings.Count > 0 AndAlso System.Configuration.ConfigurationManager.ConnectionStrings("DataFileNameLoc") IsNot Nothing Then
                 cs = System.Configuration.ConfigurationManager.ConnectionStrings("DataFileNameLoc").ConnectionString
             Else
-                cs = Imposta("ConnectionStringLoc")
+                cs = Imposta.Item("ConnectionStringLoc")
             End If
         End If
     End Sub

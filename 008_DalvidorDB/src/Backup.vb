@@ -33,7 +33,7 @@ Public Class Backup
         End Try
     End Sub
     Private Shared Sub ProgressEventHandler(ByVal sender As Object, ByVal e As Microsoft.SqlServer.Management.Smo.PercentCompleteEventArgs)
-        RaiseEvent BackupProgress(New PercentCompleteEventArgs(e.Percent, e.Error))
+        RaiseEvent BackupProgress(New PercentCompleteEventArgs(e.Percent, Nothing))
     End Sub
 
 
@@ -52,7 +52,7 @@ Public Class Backup
         End Try
     End Sub
     Private Shared Sub ProgressEventHandlerR(ByVal sender As Object, ByVal e As Microsoft.SqlServer.Management.Smo.PercentCompleteEventArgs)
-        RaiseEvent RipristinoProgress(New PercentCompleteEventArgs(e.Percent, e.Error))
+        RaiseEvent RipristinoProgress(New PercentCompleteEventArgs(e.Percent, Nothing))
     End Sub
 
 

@@ -138,7 +138,7 @@ Public Class Email
                 If CType(obj, System.Array).Length > 4 Then
                     destinatario = CStr(obj(4))
                 End If
-                If isDebug Then testo &= Environment.NewLine & Environment.NewLine & "Modalità Debug abilitata."
+                If Imposta.isDebug Then testo &= Environment.NewLine & Environment.NewLine & "Modalità Debug abilitata."
                 SpedisciEmail(oggetto, testo, tipo, attachs, destinatario)
             End If
         Catch ex As Exception
