@@ -15,6 +15,11 @@ Public Class AccessoDatiLoc
             Else
                 cs = Imposta.Item("ConnectionStringLoc")
             End If
+            ' A new local file gets its tables from SchemaLoc.sql (CREATE TABLE IF NOT EXISTS).
+            Try
+                ExecuteNonQuery(New ArrayList(IO.File.ReadAllText("SchemaLoc.sql").Split(";"c)))
+            Catch ex As Exception
+            End Try
         End If
     End Sub
 #End Region

@@ -54,6 +54,8 @@ Public Class Imposta
                 ElseIf File.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RecordiaClient\settings.xml")) Then
                     ds.ReadXml(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RecordiaClient\settings.xml"))
                 End If
+                ' Item("RecDirectory") answers from the property, so it starts from the file's value.
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Columns.Contains("RecDirectory") Then _recDirectory = CStr(ds.Tables(0).Rows(0)("RecDirectory"))
             End If
         Catch ex As Exception
 

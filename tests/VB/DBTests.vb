@@ -3,13 +3,12 @@ Imports Dalvidor.DB
 Public Class DBTests
     <Fact>
     Public Sub ImpostaLeggeLaPrimaRigaDiSettings()
-        ' settings.xml is read from the working folder, which the test run sets to the output folder
-        File.WriteAllText("settings.xml", "<s><r><RegDebug>1</RegDebug><MinSpaceByte>42</MinSpaceByte></r><r><RegDebug>0</RegDebug></r></s>")
-        Dim t = GetType(Imposta)
-        System.Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(t.TypeHandle)
-        Assert.Equal("42", CStr(Imposta.Item("MinSpaceByte")))
+        ' The shipped settings.xml is copied to the output folder, which the test run makes the working folder
+        Assert.Equal("1073741824", CStr(Imposta.Item("MinSpaceByte")))
         Assert.True(Imposta.isDebug)
+        Assert.Equal("Registrazioni", Imposta.Item("RecDirectory"))
         Assert.Null(Imposta.Item("NonEsiste"))
+        Assert.Equal("NVR-sysTimer_Elapsed(): ", Lingua.Item("MsgID4975"))
     End Sub
 
     <Fact>
