@@ -53,7 +53,7 @@ namespace SqlServer
             new Thread(() => { while (true) { var c = listener.AcceptTcpClient(); new Thread(() => Serve(c)) { IsBackground = true }.Start(); } }) { IsBackground = true }.Start();
         }
 
-        class Session { public bool FmtOnly; public int PacketSize = 4096, PacketSize2 = 4096; public byte PacketId; }
+        class Session { public bool FmtOnly; public int PacketSize = 4096, NewPacketSize = 4096; public byte PacketId; }
 
         // One client connection: read a request message, answer it, until the client closes.
         void Serve(TcpClient client)
@@ -80,11 +80,10 @@ namespace SqlServer
                             default: t.Error("TDS message type " + type + " not supported"); t.Done(0xFD, Failed, 0, 0); break;
                         }
                         Send(ns, t.ToArray(), s);
-                        if (type == 0x10) s.PacketSize = s.PacketSize2;
+                        if (type == 0x10) s.PacketSize = s.NewPacketSize;
                     }
             }
-            catch (IOException) { }
-            catch (SocketException) { }
+            catch (Exception e) { if (!(e is IOException || e is SocketException)) Console.Error.WriteLine(e); } // the connection is dropped
         }
 
         static byte[] ReadMessage(Stream ns, out byte type, out byte status)
@@ -140,7 +139,7 @@ namespace SqlServer
         static void Login(byte[] m, Session s, Tokens t)
         {
             int size = BitConverter.ToInt32(m, 8);
-            s.PacketSize2 = size < 512 || size > 32767 ? 4096 : size;
+            s.NewPacketSize = size < 512 || size > 32767 ? 4096 : size;
             int ib = BitConverter.ToUInt16(m, 68), cch = BitConverter.ToUInt16(m, 70);
             string database = cch > 0 ? Encoding.Unicode.GetString(m, ib, cch * 2) : "master";
             t.EnvChange(1, Tokens.BVarChar(database), Tokens.BVarChar("master"));
@@ -148,7 +147,7 @@ namespace SqlServer
             var ack = new Tokens();
             ack.B(1); ack.Bytes(new byte[] { 0x74, 0, 0, 0x04 }); ack.Bytes(Tokens.BVarChar("Microsoft SQL Server")); ack.Bytes(new byte[] { 11, 0, 0x0C, 0x38 });
             t.B(0xAD); t.U16(ack.Length); t.Bytes(ack.ToArray());
-            t.EnvChange(4, Tokens.BVarChar(s.PacketSize2.ToString(Inv)), Tokens.BVarChar("4096"));
+            t.EnvChange(4, Tokens.BVarChar(s.NewPacketSize.ToString(Inv)), Tokens.BVarChar("4096"));
             t.Done(0xFD, 0, 0, 0);
         }
 

@@ -2,8 +2,8 @@ Imports Dalvidor.DB
 Imports System.Data.SqlClient
 
 ''' <summary>
-''' Starts the SQL Server stand-in once per run, on the port of the shipped ConnectionString and on a
-''' new data file, as the program's start command does.
+''' Starts the SQL Server stand-in once per run on a new data file. The shipped ConnectionString is used
+''' with a free port in place of its fixed one, so that runs on one machine don't meet.
 ''' </summary>
 Friend Module ServerDiProva
     Private ReadOnly blocco As New Object
@@ -12,7 +12,12 @@ Friend Module ServerDiProva
     Sub Avvia()
         SyncLock blocco
             If server Is Nothing Then
-                Dim porta = CInt(New SqlConnectionStringBuilder(CStr(Imposta.Item("ConnectionString"))).DataSource.Split(","c)(1))
+                Dim libera As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+                libera.Start()
+                Dim porta = CType(libera.LocalEndpoint, Net.IPEndPoint).Port
+                libera.Stop()
+                Dim cs As New SqlConnectionStringBuilder(CStr(Imposta.Item("ConnectionString"))) With {.DataSource = "127.0.0.1," & porta}
+                AccessoDati.cs = cs.ConnectionString
                 If File.Exists("DatiProva.db") Then File.Delete("DatiProva.db")
                 server = SqlServer.TdsServer.Start(porta, "DatiProva.db")
             End If
