@@ -29,7 +29,7 @@ End Interface
 
 <System.Serializable()> <System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Assert, Name:="FullTrust")> Public Class VideoInfo
     Public isDecoded As Boolean = False
-    Public vframe As Integer
+    Public vframe As IntPtr
     Public vByte() As Byte
     Public width As Integer
     Public height As Integer
@@ -37,6 +37,6 @@ End Interface
     Public MediaLength As Long
     Public CurrentPosition As Integer
     Public OriginalVideoFormat As Integer
-    Public vPacket_data As Integer
+    Public vPacket_data As IntPtr
     Public FileCompleted As Boolean = False
 End Class

@@ -1,4 +1,3 @@
-Imports Dalvidor.SorgenteVideo.ICameraIP
 Imports System
 ''' <summary>
 ''' Camera status, frame rate and milliseconds between frames. Serializable, so every field must

@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Data
-Imports Dalvidor.SorgenteVideo.ICameraIP
 ''' <summary>
 ''' Groups a camera, its event rows and an optional image.
 ''' </summary>

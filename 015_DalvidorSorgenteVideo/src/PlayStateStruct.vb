@@ -1,4 +1,3 @@
-Imports Dalvidor.SorgenteVideo.IPlayBack
 ''' <summary>
 ''' Playback state and its rate, serializable like the camera state.
 ''' </summary>

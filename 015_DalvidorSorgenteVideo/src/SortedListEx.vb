@@ -1,6 +1,5 @@
 Imports System
 Imports System.Collections
-Imports Dalvidor.SorgenteVideo.ICameraIP
 ''' <summary>
 ''' Sorted list with a second map from position to key, so cameras can be reached by position.
 ''' </summary>

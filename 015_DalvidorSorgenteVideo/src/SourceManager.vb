@@ -34,6 +34,7 @@ Public Enum enCamState
     camADD = 32
     camDelete = 64
     camChange = 128
+    perso = 256
 End Enum
 
 ''' <summary>

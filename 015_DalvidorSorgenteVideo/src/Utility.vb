@@ -225,7 +225,7 @@ Public Class Utility
                     ' When biSizeImage is 0, pbuf is read as a BITMAPINFO header of
                     ' Marshal.SizeOf(bmi) bytes, and the pixel bits start right after it; dib is
                     ' not used on this path.
-                    GDI.StretchDIBits(hdc, 0, 0, DestSize.Width, DestSize.Height, 0, 0, OrgSize.Width, OrgSize.Height, CType(pbuf.ToInt32 + buf.Length, IntPtr), bmi, 0, GDIcons.SRCCOPY)
+                    GDI.StretchDIBits(hdc, 0, 0, DestSize.Width, DestSize.Height, 0, 0, OrgSize.Width, OrgSize.Height, IntPtr.Add(pbuf, buf.Length), bmi, 0, GDIcons.SRCCOPY)
                 End If
 
                 'overlay text

@@ -32,7 +32,7 @@ Public Class VerificaSpazioDisco
                 Thread.CurrentThread.IsBackground = True
                 ' Free space is measured on the drive holding _path4check. Only files directly
                 ' in that folder are candidates for deletion.
-                Dim dInfo As New DriveInfo(_path4check)
+                Dim dInfo As New DriveInfo(Path.GetFullPath(_path4check))
 
                 Dim hddError As Boolean = False
                 If dInfo.IsReady() Then
