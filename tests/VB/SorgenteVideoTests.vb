@@ -84,12 +84,12 @@ Public Class SorgenteVideoTests
         Dim cartella As String = "sv" & Guid.NewGuid.ToString("N")
         Directory.CreateDirectory(cartella)
         Dim nomi() As String = {"b.avi", "a.avi", "c.idx"}
-        Dim date_() As Date = {New Date(2003, 1, 1), New Date(2001, 1, 1), New Date(2002, 1, 1)}
+        Dim quando() As Date = {New Date(2003, 1, 1), New Date(2001, 1, 1), New Date(2002, 1, 1)}
         For i As Integer = 0 To 2
             Dim f As String = Path.Combine(cartella, nomi(i))
             File.WriteAllText(f, "x")
-            File.SetCreationTime(f, date_(i))
-            File.SetLastWriteTime(f, date_(i))
+            File.SetCreationTime(f, quando(i))
+            File.SetLastWriteTime(f, quando(i))
         Next
         ' A deletion queued as the cameras queue them: the recording rows of a camera.
         Dim inCoda As String = Path.Combine(CartellaNuova(), "q.avi")
