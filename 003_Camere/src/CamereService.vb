@@ -33,6 +33,7 @@ Public Class CamereService
                 ' again.
                 InitIPCamera = New IpCameraInit(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), -1)
             End If
+            HttpCameraListener.AvviaServer()
         Catch ex As Exception
             ShowInLog("CamereService-Init()", ex, "Sistema", "Camere Service")
             ' With the 3 second wait in RecreateTh, failed starts are retried at least 8 seconds
@@ -80,6 +81,7 @@ Public Class CamereService
             Try
 
                 ServerTerminal.Disconnect()
+                HttpCameraListener.CloseAll()
                 If InitIPCamera IsNot Nothing Then InitIPCamera.Dispose()
 
             Catch ex As Exception

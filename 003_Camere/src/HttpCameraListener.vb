@@ -1209,7 +1209,7 @@ Partial Public Class HttpCameraListener
 			End If
 
 			While Not chiudi AndAlso Not Disposed
-				context.Response.ContentType = "multipart/x-mixed-replace; boundary=--recordia"
+				If context.Response.ContentType Is Nothing Then context.Response.ContentType = "multipart/x-mixed-replace; boundary=--recordia"
 
 				sw.Reset()
 				sw.Start()
@@ -1392,7 +1392,7 @@ Partial Public Class HttpCameraListener
 
 						Dim h As SortedListEx = LCamere
 
-						If (Not h Is Nothing AndAlso h.Count > cam AndAlso Not h.Cam(cam) Is Nothing) OrElse _
+						If (camid <= 0 AndAlso Not h Is Nothing AndAlso h.Count > cam AndAlso Not h.Cam(cam) Is Nothing) OrElse _
 							(camid > 0 AndAlso Not h(camid) Is Nothing) Then
 							If comp > 0 Then
 								Dim temp As Double = (Now - lastFrameDateTime).TotalSeconds
@@ -1775,7 +1775,7 @@ Partial Public Class HttpCameraListener
 					Dim cam As Integer = CType(Connessioni(nconn), Dati).cam
 					Dim camid As Integer = CType(Connessioni(nconn), Dati).camid
 					Dim h As SortedListEx = LCamere
-					If (Not h Is Nothing AndAlso h.Count > cam AndAlso Not h.Cam(cam) Is Nothing) OrElse _
+					If (camid <= 0 AndAlso Not h Is Nothing AndAlso h.Count > cam AndAlso Not h.Cam(cam) Is Nothing) OrElse _
 					   (camid > 0 AndAlso Not h(camid) Is Nothing) Then
 						If comp > 0 Then
 							Dim temp As Double = (Now - lastFrameDateTime).TotalSeconds

@@ -462,6 +462,7 @@ Public Class IpCameraInit
     ''' settings.
     ''' </summary>
     Public Sub CamChangeLoc(ByVal e As Hashtable)
+        If e("DELETE") IsNot Nothing AndAlso CBool(e("DELETE")) Then DisposeS(CNullI(e("CAMERA_ID")))
         UpdateCameraIP(CNullI(e("CAMERA_ID")), e)
         RaiseEvent CamChange(e)
     End Sub

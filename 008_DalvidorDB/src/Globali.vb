@@ -44,6 +44,9 @@ Public Class Globali
     ''' </summary>
     Shared Sub New()
         If SizeCode = 0 Then SizeCode = 6
+        ' One colour per event id (0 recording, 1 motion, 2-3 areas, 4 zones, 5 manual logs).
+        EventColor = New Color() {ColFill, Color.LimeGreen, Color.Orange, Color.Red, Color.Yellow, Color.DimGray}
+        EventBrush = Array.ConvertAll(EventColor, Function(c) New SolidBrush(c))
     End Sub
 
 #Region " Funzioni "

@@ -19,7 +19,7 @@ Public Class Params
     ''' <param name="cameraInfo">Riferimento riga relativa alla videocamera</param>
     ''' <param name="ric">Tipo di richiesta</param>
     ''' <param name="Altro">Parametro generico</param>
-    Public Sub New(ByVal index As Integer, ByVal deviceID As String, ByVal cameraInfo As DataRow, ByVal ric As enRichiestaVd, ByVal Altro As Object)
+    Public Sub New(ByVal index As Integer, ByVal deviceID As String, ByVal cameraInfo As DataRow, Optional ByVal ric As enRichiestaVd = enRichiestaVd.unico, Optional ByVal Altro As Object = Nothing)
         ' The constructor takes deviceID second, between index and cameraInfo. Altro is untyped,
         ' so receivers must cast it.
         Me.index = index

@@ -16,6 +16,7 @@ Public Enum enRichiestaVd
 
     rec = 3
     playback = 4
+    Analogica = 5
 End Enum
 
 ''' <summary>
