@@ -13,8 +13,8 @@ Public Class AnalogCamProvider
     ''' </summary>
     Public Shared AnalogIndex As Integer = 0        'Indice di scansione dei canali analogici
     ''' <summary>
-    ''' Crossbar input handed to the next camera on the current card. It runs 0 to 4, then the
-    ''' card index advances.
+    ''' Crossbar input handed to the next camera on the current card. It runs 0 to 3 (the four
+    ''' inputs of CrossBar), then the card index advances.
     ''' </summary>
     Public Shared SubAnalogIndex As Integer = 0      'gestisce i canali tanti all'interno di uno analogico
 
@@ -46,7 +46,7 @@ Public Class AnalogCamProvider
                 CType(SorgenteVideo, AnalogCamLiveJ).AnalogIndex = AnalogIndex
                 If crossbar = 1 Then
                     CType(SorgenteVideo, AnalogCamLiveJ).SubAnalogIndex = SubAnalogIndex
-                    If SubAnalogIndex < 4 Then
+                    If SubAnalogIndex < 3 Then
                         SubAnalogIndex += 1
                     Else
                         AnalogIndex += 1

@@ -51,6 +51,13 @@ namespace AForge.Video.DirectShow
         public FilterInfo this[int index] { get { return (FilterInfo)InnerList[index]; } }
     }
 
+    public class VideoCapabilities
+    {
+        public VideoCapabilities(int width, int height) { FrameSize = new Size(width, height); MaxFrameRate = 25; }
+        public Size FrameSize { get; private set; }
+        public int MaxFrameRate { get; private set; }
+    }
+
     public class VideoCaptureDevice
     {
         // Fill colour of the frames of crossbar inputs 0 to 3.
@@ -68,6 +75,12 @@ namespace AForge.Video.DirectShow
                 throw new ArgumentException("No such video capture device: " + monikerString);
             name = monikerString.Substring(monikerString.IndexOf(':', FilterInfoCollection.MonikerPrefix.Length) + 1);
             DesiredFrameRate = 25;
+        }
+
+        // The frame sizes every generated device offers.
+        public VideoCapabilities[] VideoCapabilities
+        {
+            get { return new[] { new VideoCapabilities(320, 240), new VideoCapabilities(640, 480), new VideoCapabilities(720, 576), new VideoCapabilities(720, 480) }; }
         }
 
         public Size DesiredFrameSize { get; set; }
