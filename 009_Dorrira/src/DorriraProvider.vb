@@ -3,7 +3,7 @@ Imports System.Threading
 Imports Dalvidor.SorgenteVideo
 Imports Dalvidor.DB
 Imports System.Collections
-Imports HHNetInterface
+Imports Dorrira.HHNetInterface
 
 ''' <summary>
 ''' Video provider that creates, caches and starts camera sources and builds the settings panel.

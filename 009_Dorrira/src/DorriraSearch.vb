@@ -6,7 +6,7 @@ Imports System.Net.NetworkInformation
 Imports Dalvidor.DB
 Imports System.Runtime.InteropServices
 Imports Dalvidor.SorgenteVideo
-Imports HHNetInterface
+Imports Dorrira.HHNetInterface
 
 ''' <summary>
 ''' Finds cameras through the native broadcast search and returns one Hashtable per camera channel,
@@ -68,7 +68,7 @@ Public Class DorriraSearch
             If duplicati(link("VideoServerID")) Is Nothing AndAlso
                 Not String.IsNullOrEmpty(link("ModelName")) Then
                 duplicati(link("VideoServerID")) = link("VideoServerID")
-                link("Marca") = "Dalvidor"
+                link("Marca") = "Dorrira"
                 link("HostName") = pDeviceName.ToString 'compara da qua in poi
                 link("Mac") = Globali.GetHexMacAddress(m)
                 link("HPort") = wPortWeb
