@@ -79,7 +79,8 @@ Public Class ServerSearchV2
             s.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Broadcast, &H1)
 
             Dim szBufSend(100) As Byte
-            Dim myEndPoint As New IPEndPoint(IPAddress.Broadcast, 6005)
+            ' The setting ZalvaRelRicercaIP can point the search at one address (this machine in tries).
+            Dim myEndPoint As New IPEndPoint(If(String.IsNullOrEmpty(Dalvidor.DB.Imposta.Item("ZalvaRelRicercaIP")), IPAddress.Broadcast, IPAddress.Parse(Dalvidor.DB.Imposta.Item("ZalvaRelRicercaIP"))), 6005)
             ' The request is 9 bytes: the ASCII digits followed by a NUL terminator. The same
             ' bytes are sent in both phases.
             szBufSend = System.Text.Encoding.ASCII.GetBytes("80503736" & Chr(0))
@@ -128,10 +129,10 @@ Public Class ServerSearchV2
             Else
 
                 Dim i As Integer
-                Dim tmphead(3) As Byte
+                Dim tmphead(7) As Byte
                 Dim sHeader As String
                 For i = 0 To nTotal6005 - 1
-                    Array.Copy(socketbuffer6005, i, tmphead, 0, 4)
+                    Array.Copy(socketbuffer6005, i, tmphead, 0, 8)
                     sHeader = System.Text.Encoding.ASCII.GetString(tmphead)
                     Array.Clear(tmphead, 0, tmphead.Length)
                     If sHeader.ToUpper = "ZALVAREL" Then
@@ -171,7 +172,7 @@ Public Class ServerSearchV2
                     End If
                 Next
                 For i = 0 To nTotal6006 - 1
-                    Array.Copy(socketbuffer6006, i, tmphead, 0, 4)
+                    Array.Copy(socketbuffer6006, i, tmphead, 0, 8)
                     sHeader = System.Text.Encoding.ASCII.GetString(tmphead)
                     Array.Clear(tmphead, 0, tmphead.Length)
                     If sHeader.ToUpper = "ZALVAREL" Then
