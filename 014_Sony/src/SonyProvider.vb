@@ -114,13 +114,14 @@ Public Class SonyProvider
                     dic(dicCam("IP")) = dicCam("IP")
 
                     dicCam("Marca") = "Sony"
-                    ' ModelName, HostName and ProductID all take name_, and Port and HPort both
-                    ' take port_.
+                    ' ModelName and HostName take name_, and Port and HPort both take port_.
+                    ' ProductID is prefixed with "callalio", the prefix the host routes to this
+                    ' provider.
                     dicCam("Channel") = de.general_info_.channel_id_
                     dicCam("HostName") = de.general_info_.name_
                     dicCam("Mac") = de.network_info_.mac_addr_.ToString
                     dicCam("Port") = de.connect_info_.port_
-                    dicCam("ProductID") = de.general_info_.name_
+                    dicCam("ProductID") = "callalio-" & de.general_info_.name_
                     dicCam("SerialNumber") = de.general_info_.serial_
                     dicCam("Version") = de.general_info_.version_
                     dicCam("HPort") = de.connect_info_.port_
