@@ -53,7 +53,6 @@ Partial Public Class HttpCameraListener
 				Dim th As New Thread(AddressOf richiesta.ProcessRequest) With {.Name = "WebServer-Richiesta", .IsBackground = True}
 				th.Start()
 			Catch ex As Exception
-				ShowInLog("HttpCameraListener:Ascolta", ex, "Sistema", "Camere Service")
 			End Try
 		End While
 	End Sub
