@@ -36,13 +36,14 @@ Partial Public Class HttpCameraListener
 			If server IsNot Nothing Then Exit Sub
 			If porta = 0 Then porta = CStrI(Imposta.Item("HttpPort"))
 			If Connessioni Is Nothing Then Connessioni = Hashtable.Synchronized(New Hashtable)
+			Dim prefisso As String = String.Format("http://{0}:{1}/", CNullS(Imposta.Item("HttpIP")), porta)
 			Dim s As New HttpListener
-			s.Prefixes.Add(String.Format("http://{0}:{1}/", CNullS(Imposta.Item("HttpIP")), porta))
+			s.Prefixes.Add(prefisso)
 			s.Start()
 			server = s
 			Dim th As New Thread(AddressOf Ascolta) With {.Name = "WebServer", .IsBackground = True}
 			th.Start()
-			ShowInLog("Sistema", "Web server in ascolto su " & s.Prefixes(0), "Sistema", "Camere Service", False)
+			ShowInLog("Sistema", "Web server in ascolto su " & prefisso, "Sistema", "Camere Service", False)
 		End SyncLock
 	End Sub
 

@@ -3,6 +3,7 @@ Imports System.Net
 Imports System.Windows.Forms
 Imports Camere
 Imports Dalvidor.DB
+Imports Dalvidor.SorgenteVideo
 
 ''' <summary>
 ''' Starts the program's camera service once, as Form1 does, on the test database with a Demo
@@ -31,6 +32,10 @@ Friend Module ProgrammaDiProva
                 While (IpCameraInit.bInInitCam OrElse Not IpCameraInit.IPCamere.Contains(Demo)) AndAlso Now < limite
                     Threading.Thread.Sleep(100)
                 End While
+                ' The Demo camera is live once its first frame is drawn.
+                While CType(IpCameraInit.IPCamere(Demo), ICameraIP).camState.stato <> enCamState.play AndAlso Now < limite
+                    Threading.Thread.Sleep(100)
+                End While
             End If
         End SyncLock
     End Sub
@@ -57,6 +62,8 @@ Public Class CamereTests
     Public Sub JpegDiUnaTelecameraEDelQuadroNellaMisuraChiesta()
         Using img = Immagine("jpeg?camid=" & Demo & "&ris=400x300")
             Assert.Equal(New Size(400, 300), img.Size)
+            ' a drawn frame, not the black picture of a camera without frames
+            Assert.True(img.GetPixel(2, 2).G > 20)
         End Using
         Using img = Immagine("jpeg?quad=4&cam=0&ris=640x480")
             Assert.Equal(New Size(640, 480), img.Size)
@@ -64,8 +71,9 @@ Public Class CamereTests
     End Sub
 
     <Fact>
-    Public Sub MjpegDaPiuFotogrammiSullaStessaConnessione()
-        Dim rq = CType(WebRequest.Create(Url & "mjpeg?camid=" & Demo & "&ris=320x240"), HttpWebRequest)
+    Public Sub MjpegDaPiuFotogrammiFinoACmd9()
+        Dim chiave = Guid.NewGuid.ToString("N")
+        Dim rq = CType(WebRequest.Create(Url & "mjpeg?camid=" & Demo & "&ris=320x240&nconn=" & chiave), HttpWebRequest)
         Using rs = rq.GetResponse(), st = rs.GetResponseStream()
             Assert.StartsWith("multipart/x-mixed-replace", rs.ContentType)
             Dim letti As New System.Text.StringBuilder
@@ -75,6 +83,13 @@ Public Class CamereTests
                 Assert.True(n > 0, "lo stream si è chiuso")
                 letti.Append(System.Text.Encoding.ASCII.GetString(buf, 0, n))
             End While
+            ' cmd=9 on the connection's key ends the stream
+            Testo("?nconn=" & chiave & "&cmd=9")
+            Dim finito = Threading.Tasks.Task.Run(Sub()
+                                                      While st.Read(buf, 0, buf.Length) > 0
+                                                      End While
+                                                  End Sub)
+            Assert.True(finito.Wait(10000), "cmd=9 non ha chiuso lo stream")
         End Using
     End Sub
 
@@ -89,7 +104,7 @@ Public Class CamereTests
         Dim id = CamereManager.InsertIPCameraOnly(New Hashtable From {{"CAMERA_NAME", "Nuova"}, {"PRODUCT_ID", "Demo"}, {"TipoConnessione", 1}})
         Assert.False(IpCameraInit.IPCamere.Contains(id))
         Testo("?insertCam=1&camid=" & id)
-        Assert.Equal("Nuova", CType(IpCameraInit.IPCamere(id), Dalvidor.SorgenteVideo.ICameraIP).CameraName)
+        Assert.Equal("Nuova", CType(IpCameraInit.IPCamere(id), ICameraIP).CameraName)
         CamereManager.DeleteIPCamera(New Hashtable From {{"CAMERA_ID", id}})
         Testo("?deleteCam=1&camid=" & id)
         Assert.False(IpCameraInit.IPCamere.Contains(id))
