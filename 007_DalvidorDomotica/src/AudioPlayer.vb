@@ -57,7 +57,7 @@ Public Class AudioPlayer
         Dim source As Object = Nothing
         Try
             Dim CLSID_FilterGraph As New Guid(&HE436EBB3UI, &H524F, &H11CE, &H9F, &H53, &H0, &H20, &HAF, &HB, &HA7, &H70)
-            t = Type.GetTypeFromCLSID(CLSID_FilterGraph)
+            t = GetType(FilterGraph)
             If t Is Nothing Then
                 Throw New NotSupportedException("DirectX (8.1 or higher) not installed?")
             End If

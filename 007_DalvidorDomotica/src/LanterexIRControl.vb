@@ -51,15 +51,15 @@ Public Class LanterexIRControl
             lanterexIR = New ClsIRWdt
             aIR = lanterexIR
             ' COM3 is used when the WinSerialPortName setting is empty.
-            If String.IsNullOrEmpty(CNullS(Imposta("WinSerialPortName"))) Then
+            If String.IsNullOrEmpty(CNullS(Imposta.Item("WinSerialPortName"))) Then
                 lanterexIR.PortWDT = "COM3"
             Else
-                lanterexIR.PortWDT = CNullS(Imposta("WinSerialPortName"))
+                lanterexIR.PortWDT = CNullS(Imposta.Item("WinSerialPortName"))
             End If
             lanterexIR.OpenPortWDT()
             ' The watchdog always runs outside debug. Only a debug run with the DisableWD setting
             ' at 1 skips it.
-            If Not isDebug OrElse CStrI(Imposta("DisableWD")) <> 1 Then
+            If Not Imposta.isDebug OrElse CStrI(Imposta.Item("DisableWD")) <> 1 Then
                 lanterexIR.TimeoutWDT = 119
                 WatchdogTMR = New System.Timers.Timer(10000)
                 WatchdogTMR.AutoReset = True
@@ -68,7 +68,7 @@ Public Class LanterexIRControl
             End If
         Catch ex As Exception
             lanterexIR = Nothing
-            ShowInLog("NVR-LanterexIRControl-Avvia(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-Avvia(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
     Public Shared Sub sendEnableTelecamere(ByVal enableCams() As Boolean)
@@ -94,7 +94,7 @@ Public Class LanterexIRControl
 
             End If
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-sendEnableTelecamere(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-sendEnableTelecamere(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
 
@@ -114,7 +114,7 @@ Public Class LanterexIRControl
 
             End If
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-ON_OutputWDT(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-ON_OutputWDT(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
     Public Sub OFF_OutputWDT(ByVal outN As Byte)
@@ -133,7 +133,7 @@ Public Class LanterexIRControl
 
             End If
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-OFF_OutputWDT(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-OFF_OutputWDT(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
 
@@ -159,7 +159,7 @@ Public Class LanterexIRControl
             ' Only the first of a run of failing ticks is logged. A later tick that succeeds
             ' re-arms the log.
             If Not WatchDogHinErr Then
-                ShowInLog("NVR-LanterexIRControl-WatchdogTMR_Elapsed(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+                ShowInLog("NVR-LanterexIRControl-WatchdogTMR_Elapsed(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
             End If
             WatchDogHinErr = True
         End Try
@@ -169,7 +169,7 @@ Public Class LanterexIRControl
         Try
             RaiseEvent CommandReceived(tipo, cmd)
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-lanterexIR_CommandReceived(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-lanterexIR_CommandReceived(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
     Private Sub lanterexIR_OnError(ByVal ex As System.Exception, ByVal owner As String) Handles lanterexIR.OnError
@@ -178,7 +178,7 @@ Public Class LanterexIRControl
             If owner = "sp_OnComm" Then
             End If
         Catch ex2 As Exception
-            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnError(): " & Lingua("m5", "Si è verificato un errore"), ex2, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnError(): " & Lingua.Item("m5", "Si è verificato un errore"), ex2, "Sistema", "Recordia")
         End Try
     End Sub
     Private Sub lanterexIR_OnINPUTCommand(ByVal InputN As Byte, ByVal InputLen As Byte, ByVal DataInput() As Byte) Handles lanterexIR.OnINPUTCommand
@@ -197,14 +197,14 @@ Public Class LanterexIRControl
             ' A copy is stored so that later writes to the caller's array cannot hide a change.
             ingressiOld(InputN) = DataInput.Clone
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnINPUTCommand(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnINPUTCommand(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
     Private Sub lanterexIR_OnIRCommand(ByVal DataIR() As Byte, ByVal ir_type As ClsIRWdt.IR_TYPE) Handles lanterexIR.OnIRCommand
         Try
             RaiseEvent OnIRCommand(DataIR, ir_type)
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnIRCommand(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnIRCommand(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
 
     End Sub
@@ -212,7 +212,7 @@ Public Class LanterexIRControl
         Try
             RaiseEvent OnIRSelectReceived(cmd)
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnIRSelectReceived(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-lanterexIR_OnIRSelectReceived(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
 
     End Sub
@@ -229,7 +229,7 @@ Public Class LanterexIRControl
                 End If
             End If
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-SendCodeIRTX(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-SendCodeIRTX(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
     End Sub
 
@@ -241,7 +241,7 @@ Public Class LanterexIRControl
                 lanterexIR = Nothing
             End If
         Catch ex As Exception
-            ShowInLog("NVR-LanterexIRControl-Chiudi(): " & Lingua("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+            ShowInLog("NVR-LanterexIRControl-Chiudi(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
 
     End Sub
