@@ -79,6 +79,12 @@ Public Class FullScheduler 'sceglie tra tutti membri considerando il giorno dell
     ''' </summary>
     Public ora As DateTime
 
+    Public Sub New(Optional ByVal ms As Integer = 30000)
+        sysTimer = New System.Timers.Timer(ms)
+        sysTimer.AutoReset = True
+        sysTimer.Start()
+    End Sub
+
 #Region "Evento"
 
     'Dichiariamo l'evento
@@ -137,6 +143,7 @@ Public Class FullScheduler 'sceglie tra tutti membri considerando il giorno dell
         If Not Me.disposedValue Then
             If disposing Then
                 ' spazio per liberare altri oggetti hostati   
+                sysTimer.Dispose()
             End If
             ' spazio per liberare le risorse non gestite condivise         
         End If
@@ -159,6 +166,10 @@ Public Class BackupScheduler
     Private Shared _enabled As Boolean = False
 
     Public Shared Sub Start(ByVal enabled As Boolean, ByVal giornoS As Integer, ByVal ora As Date)
+        _enabled = enabled
+        If BackupTimer Is Nothing Then BackupTimer = New FullScheduler
+        BackupTimer.giornoS = giornoS
+        BackupTimer.ora = ora
     End Sub
 
     ''' <summary>

@@ -407,7 +407,7 @@ Public Class Globali
                     If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                         With ds.Tables(0).Rows(0)
                             Utente.ShortName = TypeCheck.CNullS(.Item("ShortName"))
-                            Utente.Codice = TypeCheck.CNullS(.Item("ShortName"))
+                            Utente.Codice = psw
                             Utente.LongName = TypeCheck.CNullS(.Item("LongName"))
                             Utente.ruolo = TypeCheck.CNullI(.Item("n"))
                             Utente.id = TypeCheck.CNullI(.Item("ID_Code"))

@@ -75,19 +75,63 @@ Public Class LogCentraleManager
         Return Acc.LeggiDati(strComm, False, "Log_Eventi_Centrale")
     End Function
 
+    ''' <summary>
+    ''' isAltro picks Log_Eventi_Altro (the throttled CambioStato and Motion events of
+    ''' clsEventiCentrale), else Log_Eventi_Centrale. Keys with a Nothing value are left out; a row
+    ''' without LogIdC gets a new one.
+    ''' </summary>
     Public Shared Function Insert(dati As Hashtable, Optional isAltro As Boolean = False)
-        Return Nothing
+        If dati Is Nothing OrElse dati.Count = 0 Then Return -1
+        If dati("LogIdC") Is Nothing Then dati("LogIdC") = Guid.NewGuid
+        Dim campi As String = String.Empty
+        Dim valori As String = String.Empty
+        Dim Parametri As New List(Of SqlClient.SqlParameter)
+        For Each item As DictionaryEntry In dati
+            If item.Value IsNot Nothing Then
+                campi &= String.Format("{0},", item.Key)
+                valori &= String.Format("@{0},", item.Key)
+                Parametri.Add(New SqlClient.SqlParameter("@" & item.Key.ToString, item.Value))
+            End If
+        Next
+        Dim strComm As String = String.Format("INSERT INTO {0} ({1}) VALUES({2})", Tabella(isAltro), campi.TrimEnd(","), valori.TrimEnd(","))
+        Dim Acc As New AccessoDati
+        Return Acc.ExecuteScalar(strComm, Parametri.ToArray)
     End Function
 
-
+    ''' <summary>
+    ''' dati must hold LogIdC; the other keys are written.
+    ''' </summary>
     Public Shared Sub Update(dati As Hashtable, Optional isAltro As Boolean = False)
+        Dim campi As String = String.Empty
+        Dim Parametri As New List(Of SqlClient.SqlParameter)
+        For Each item As DictionaryEntry In dati
+            If item.Value IsNot Nothing Then
+                If item.Key.ToString.ToLower <> "logidc" Then campi &= String.Format("{0}=@{0},", item.Key)
+                Parametri.Add(New SqlClient.SqlParameter("@" & item.Key.ToString, item.Value))
+            End If
+        Next
+        Dim strComm As String = String.Format("UPDATE {0} SET {1} WHERE LogIdC=@LogIdC", Tabella(isAltro), campi.TrimEnd(","))
+        Dim Acc As New AccessoDati
+        Acc.ExecuteNonQuery(strComm, Parametri.ToArray)
     End Sub
 
     Public Shared Sub Delete(DataOraEv As DateTime, Optional isAltro As Boolean = False)
+        Dim Param() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@DataOraEv", DataOraEv)}
+        Dim Acc As New AccessoDati
+        Acc.ExecuteNonQuery("DELETE FROM " & Tabella(isAltro) & " WHERE DataOraEv=@DataOraEv", Param)
     End Sub
     Public Shared Sub Delete(LogIdC As Guid, Optional isAltro As Boolean = False)
+        Dim Param() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@LogIdC", LogIdC)}
+        Dim Acc As New AccessoDati
+        Acc.ExecuteNonQuery("DELETE FROM " & Tabella(isAltro) & " WHERE LogIdC=@LogIdC", Param)
     End Sub
 
     Public Shared Sub DeleteAll(isAltro As Boolean)
+        Dim Acc As New AccessoDati
+        Acc.ExecuteNonQuery("DELETE FROM " & Tabella(isAltro))
     End Sub
+
+    Private Shared Function Tabella(isAltro As Boolean) As String
+        Return If(isAltro, "Log_Eventi_Altro", "Log_Eventi_Centrale")
+    End Function
 End Class

@@ -1,7 +1,7 @@
 Public Class SystemScheduler
     Public Shared WithEvents SystemTimer As New Scheduler(10000)
     Public Shared Sub [Start]()
-
+        If SystemTimer Is Nothing Then SystemTimer = New Scheduler(10000)
     End Sub
     Public Shared Event TimeElapsed(ByVal sender As Object, ByVal e As SchedulerEventArgs)
     ''' <summary>
