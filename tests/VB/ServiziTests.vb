@@ -124,7 +124,7 @@ Public Class ServiziTests
     <Fact>
     Public Sub FullSchedulerScattaAlSuoGiornoEOra()
         ' Away from the end of a minute, so that the chosen minute is still the current one while the timers tick
-        If Now.Second > 55 Then Thread.Sleep((61 - Now.Second) * 1000)
+        If Now.Second > 50 Then Thread.Sleep((61 - Now.Second) * 1000)
         Dim adesso = Now
         Dim oggi = New SchedulerEventArgs(adesso).DayOfWeek
         Dim scatti As New Concurrent.ConcurrentQueue(Of SchedulerEventArgs), altri = 0
@@ -135,7 +135,7 @@ Public Class ServiziTests
             giusto.ora = adesso
             altroGiorno.giornoS = oggi Mod 7 + 1
             altroGiorno.ora = adesso
-            Thread.Sleep(1500)
+            Thread.Sleep(3000)
         End Using
         ' Once in its minute, however often the timer ticks
         Assert.Equal(New Date(adesso.Year, adesso.Month, adesso.Day, adesso.Hour, adesso.Minute, 0), scatti.Single().TM)
