@@ -24,6 +24,7 @@ Public Class DemoPlayJ
     Private _nFrame As Integer = 0
     Private ReadOnly _lock As New Object
     Private WithEvents _timer As New Timers.Timer(125)
+    Private ReadOnly _rec As New Registrazione(Me)
 
     Public Sub New(ByVal index As Integer, ByVal cameraInfo As DataRow, ByVal altro As Object)
         _index = index
@@ -108,14 +109,12 @@ Public Class DemoPlayJ
         Return Nothing
     End Function
 
-    ' Recording comes with issue [E] (the shared recording path).
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        Return False
+        Return _rec.Avvia()
     End Function
 
-    ' Recording comes with issue [E] (the shared recording path).
     Public Function StopRec() As Object Implements ICameraIP.StopRec
-        Return Nothing
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -144,7 +143,7 @@ Public Class DemoPlayJ
 #Region "Properties"
     Public Property camState() As CamStateStruct Implements ICameraIP.camState
         Get
-            Return _stato
+            Return _rec.Stato(_stato)
         End Get
         Set(ByVal value As CamStateStruct)
             _stato = value
@@ -225,6 +224,7 @@ Public Class DemoPlayJ
 #End Region
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         _timer.Stop()
         _timer.Dispose()
         SyncLock _lock
