@@ -34,6 +34,7 @@ Public Class CamereService
                 InitIPCamera = New IpCameraInit(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), -1)
             End If
             HttpCameraListener.AvviaServer()
+            AvviaMediaServer()
         Catch ex As Exception
             ShowInLog("CamereService-Init()", ex, "Sistema", "Camere Service")
             ' With the 3 second wait in RecreateTh, failed starts are retried at least 8 seconds
@@ -41,6 +42,25 @@ Public Class CamereService
             Threading.Thread.Sleep(5000)
             Recreate()
         End Try
+    End Sub
+
+    Private Shared portaMedia As Integer = 0
+    ''' <summary>
+    ''' The playback's media server (RemoteMediaFile) on porta, else on RemotingPort of the settings,
+    ''' and once the players' proxy to it (SVGlobali.RemoteMediaFileProxy, which PlaybackCTL reads).
+    ''' While its channel is up later calls do nothing; after Recreate's Disconnect it starts again on
+    ''' the same port.
+    ''' </summary>
+    Public Shared Sub AvviaMediaServer(Optional ByVal porta As Integer = 0)
+        SyncLock GetType(RemoteMediaFile)
+            If Runtime.Remoting.Channels.ChannelServices.GetChannel("TCP-Media") IsNot Nothing Then Exit Sub
+            If porta <> 0 Then portaMedia = porta
+            If portaMedia = 0 Then portaMedia = CStrI(Dalvidor.DB.Imposta.Item("RemotingPort"))
+            ServerTerminal.StartListening(portaMedia, GetType(RemoteMediaFile), "TCP-Media")
+            If Dalvidor.SorgenteVideo.SVGlobali.RemoteMediaFileProxy Is Nothing Then
+                Dalvidor.SorgenteVideo.SVGlobali.RemoteMediaFileProxy = CType(New ClientTerminal().Connect("127.0.0.1", portaMedia, GetType(IRemoteMediaFile), "TCP-Player"), IRemoteMediaFile)
+            End If
+        End SyncLock
     End Sub
 
     Public Shared Sub Recreate()

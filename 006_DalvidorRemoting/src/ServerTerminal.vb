@@ -24,7 +24,8 @@ Public Class ServerTerminal
         Dim objMode As WellKnownObjectMode = WellKnownObjectMode.Singleton
         Dim entry As WellKnownServiceTypeEntry
         entry = New WellKnownServiceTypeEntry(tipo, objName, objMode)
-        RemotingConfiguration.RegisterWellKnownServiceType(entry)
+        ' Registered once: after Disconnect only the channel comes back (a second registration throws).
+        If Not RemotingConfiguration.GetRegisteredWellKnownServiceTypes().Any(Function(t) t.ObjectUri = objName) Then RemotingConfiguration.RegisterWellKnownServiceType(entry)
     End Sub
 
     Public Shared Sub Disconnect()
