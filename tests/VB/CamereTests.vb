@@ -27,6 +27,11 @@ Friend Module ProgrammaDiProva
                 libera.Stop()
                 HttpCameraListener.AvviaServer(porta)
                 Url = "http://127.0.0.1:" & porta & "/"
+                ' the playback's media server too, on a free port
+                libera.Start()
+                porta = CType(libera.LocalEndpoint, IPEndPoint).Port
+                libera.Stop()
+                CamereService.AvviaMediaServer(porta)
                 servizio = New CamereService
                 Dim limite = Now.AddSeconds(30)
                 While (IpCameraInit.bInInitCam OrElse Not IpCameraInit.IPCamere.Contains(Demo)) AndAlso Now < limite

@@ -1,0 +1,133 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports Camere
+Imports Dalvidor.DB
+Imports Dalvidor.SorgenteVideo
+
+''' <summary>
+''' Recording, calendar, playback and disk watcher through the running program (ProgrammaDiProva)
+''' and its Demo camera. One class, so its recordings are made one at a time.
+''' </summary>
+Public Class RegistrazioniTests
+    Public Sub New()
+        ProgrammaDiProva.Avvia()
+    End Sub
+
+    Private Shared ReadOnly Property Telecamera As ICameraIP
+        Get
+            Return CType(IpCameraInit.IPCamere(Demo), ICameraIP)
+        End Get
+    End Property
+
+    ''' <summary>Records the Demo camera over HTTP for ms milliseconds; its LOG_RECORDING row.</summary>
+    Private Shared Function Registra(ByVal ms As Integer) As DataRow
+        Testo("?startRec=1&camid=" & Demo)
+        Assert.Equal(enCamState.rec, Telecamera.camState.stato And enCamState.rec)
+        Threading.Thread.Sleep(ms)
+        Testo("?stopRec=1&camid=" & Demo)
+        Assert.Equal(enCamState.play, Telecamera.camState.stato)
+        Return CamereManager.GetRecording(Telecamera.RECORDING_ID).Tables(0).Rows(0)
+    End Function
+
+    Private Shared Function Tempi(ByVal riga As DataRow) As Long()
+        Dim idx As String = Path.ChangeExtension(CStr(riga("FILELOCATION")), ".idx")
+        Return File.ReadAllText(idx).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) CLng(l)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub RegistrareDaFileIndiceERiga()
+        Dim riga = Registra(3000)
+        Dim avi As String = CStr(riga("FILELOCATION"))
+        Assert.True(Path.IsPathRooted(avi) AndAlso File.Exists(avi))
+        Assert.Equal(Path.GetFullPath(CStr(Imposta.Item("RecDirectory"))), Path.GetDirectoryName(avi))
+        Dim durata = CDate(riga("ENDTIME")) - CDate(riga("STARTTIME"))
+        Assert.InRange(durata.TotalSeconds, 2.5, 3.5)
+        ' one line a frame, 8 a second: milliseconds from STARTTIME, the last one at ENDTIME
+        Dim t = Tempi(riga)
+        Assert.Equal(0L, t(0))
+        Assert.InRange(t.Length, 18, 26)
+        Assert.Equal(t.OrderBy(Function(x) x), t)
+        Assert.InRange(t.Last, CLng(durata.TotalMilliseconds) - 5, CLng(durata.TotalMilliseconds) + 5)
+    End Sub
+
+    <Fact>
+    Public Sub CalendarioERecAvTrovanoLaRegistrazione()
+        Dim riga = Registra(2500)
+        Dim inizio = CDate(riga("STARTTIME")), fine = CDate(riga("ENDTIME"))
+        Dim id = riga("RECORDING_ID").ToString
+        Dim giorno = "cam=" & Demo & "&recD=" & inizio.ToString("yyyy-MM-dd") & "&width=800"
+        Assert.Contains("javascript:H=" & inizio.Hour & ";VerSelVideo();", Testo("js?cmd=usemapday&H=-1&" & giorno))
+        Dim ora = Testo("js?cmd=usemapday&H=" & inizio.Hour & "&" & giorno)
+        Assert.Contains(id, ora)
+        Assert.Contains(inizio.ToString("HH:mm:ss") & " - " & fine.ToString("HH:mm:ss"), ora)
+        ' the picture that usemapday built: 60 minutes of 13 px
+        Using img = Immagine("jpeg?img=playback&H=" & inizio.Hour & "&" & giorno)
+            Assert.Equal(60 * 13 + 13, img.Width)
+        End Using
+        Assert.Contains("recid='" & id & "'", Testo("js?sID=cal&cmd=recAvInda&cam=" & Demo & "&time=" & inizio.AddSeconds(-1).ToFileTime))
+        Assert.Contains("recid='" & id & "'", Testo("js?sID=cal&cmd=recAvIndb&cam=" & Demo & "&time=" & fine.AddSeconds(1).ToFileTime))
+    End Sub
+
+    <Fact>
+    Public Sub PlaybackDaFotogrammiEComandiMuovonoIlTempo()
+        Dim riga = Registra(4000)
+        Dim play = "jpeg?sID=pb&ris=320x240&play=" & riga("RECORDING_ID").ToString
+        Testo(play & "&cmd=8")
+        Threading.Thread.Sleep(800)
+        Dim primo, secondo As Bitmap
+        primo = Immagine(play)
+        Threading.Thread.Sleep(600)
+        secondo = Immagine(play)
+        Assert.Equal(New Size(320, 240), primo.Size)
+        ' decoded frames of the Demo camera (its gradient, not the black picture), moving on
+        Assert.True(primo.GetPixel(300, 220).G > 40)
+        Assert.NotEqual(New Utility().BmpToByte(primo), New Utility().BmpToByte(secondo))
+
+        Dim pb As IPlayback = CType(HttpCameraListener.Sessioni("pb"), clsSessione).PlaybackCam
+        Dim t = Tempi(riga), inizio = CDate(riga("STARTTIME"))
+        Dim Ms = Function() CLng((pb.CurrentTime - inizio).TotalMilliseconds)
+        Testo(play & "&cmd=3")
+        Threading.Thread.Sleep(400)
+        Assert.Equal(enPlayState.pause, pb.PlayState.stato)
+        Dim fermo = Ms()
+        Threading.Thread.Sleep(400)
+        Assert.Equal(fermo, Ms())
+        Dim k = Array.IndexOf(t, fermo)
+        Assert.True(k > 0)
+        ' step forward and back: one line of the .idx each
+        Testo(play & "&cmd=5")
+        Assert.Equal(t(k + 1), Ms())
+        Testo(play & "&cmd=4")
+        Assert.Equal(t(k), Ms())
+        ' cmd=-3: BeginTime + 2 s, the frame at or before it
+        Testo(play & "&cmd=-3")
+        Assert.Equal(t.Last(Function(x) x <= 2000), Ms())
+    End Sub
+
+    <Fact>
+    Public Sub SorveglianzaDiscoCancellaPrimaLaPiuVecchiaConLaSuaRiga()
+        Dim vecchia = Registra(1500)
+        Threading.Thread.Sleep(300)
+        Dim nuova = Registra(1500)
+        Dim cancellati As New List(Of String)
+        Dim gestore As VerificaSpazioDisco.OnDeleteEventHandler = Sub(s, e) cancellati.Add(e.FileName)
+        Dim vsd = IpCameraInit.vsd
+        Dim minimo = GetType(VerificaSpazioDisco).GetField("_minSpace", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim vecchioMinimo = minimo.GetValue(vsd)
+        ' less free space than asked: one tick of the program's watcher
+        AddHandler vsd.OnDelete, gestore
+        minimo.SetValue(vsd, Long.MaxValue)
+        Try
+            Dim tick = GetType(VerificaSpazioDisco).GetMethod("tCheck_Elapsed", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Threading.Tasks.Task.Run(Sub() tick.Invoke(vsd, {Nothing, Nothing})).Wait()
+        Finally
+            minimo.SetValue(vsd, vecchioMinimo)
+            RemoveHandler vsd.OnDelete, gestore
+        End Try
+        Dim v = cancellati.IndexOf(CStr(vecchia("FILELOCATION"))), n = cancellati.IndexOf(CStr(nuova("FILELOCATION")))
+        Assert.True(v >= 0 AndAlso v < n)
+        Assert.False(File.Exists(CStr(vecchia("FILELOCATION"))))
+        Assert.Equal(0, CamereManager.GetRecording(CType(vecchia("RECORDING_ID"), Guid)).Tables(0).Rows.Count)
+        Assert.Equal(0, CamereManager.GetRecording(CType(nuova("RECORDING_ID"), Guid)).Tables(0).Rows.Count)
+    End Sub
+End Class
