@@ -30,6 +30,7 @@ Public Class ZalvaRelIPCamera
     Private dib As BITMAPINFO
     Private ultimoFrame As DateTime = DateTime.MinValue
     Private _camState As New CamStateStruct(enCamState.disconnesso, 0, 0, 0)
+    Private ReadOnly _rec As New Registrazione(Me)
     Private riconnetti As Boolean = False
     Private ReadOnly fermo As New ManualResetEvent(False)
     Private emailSospesaFino As DateTime = DateTime.MinValue
@@ -166,7 +167,7 @@ Public Class ZalvaRelIPCamera
             Dim testo As String = If(TextEnable, CameraName & " " & DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"), Nothing)
             Dim pin As GCHandle = GCHandle.Alloc(frame, GCHandleType.Pinned)
             Try
-                Return Utility.ResizeImageGDI(pin.AddrOfPinnedObject, frameSize, size, testo, Utility.GetResImage(_camState.stato), Nothing, dib)
+                Return Utility.ResizeImageGDI(pin.AddrOfPinnedObject, frameSize, size, testo, Utility.GetResImage(camState.stato), Nothing, dib)
             Finally
                 pin.Free()
             End Try
@@ -220,13 +221,11 @@ Public Class ZalvaRelIPCamera
     End Sub
 
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Avvia()
     End Function
 
     Public Function StopRec() As Object Implements ICameraIP.StopRec
-        ' joined to the shared recording path by issue [E]
-        Return Nothing
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -247,7 +246,7 @@ Public Class ZalvaRelIPCamera
 #Region "Properties"
     Public Property camState() As CamStateStruct Implements ICameraIP.camState
         Get
-            Return _camState
+            Return _rec.Stato(_camState)
         End Get
         Set(ByVal value As CamStateStruct)
             _camState = value
@@ -307,6 +306,7 @@ Public Class ZalvaRelIPCamera
 
     ''' <summary>Stops the connection thread and closes the SDK interface.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         fermo.Set()
         SyncLock Me
             If disposedValue Then Return

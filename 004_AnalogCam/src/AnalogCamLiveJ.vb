@@ -56,7 +56,7 @@ Public Class AnalogCamLiveJ
                         If Not perso Then RaiseEvent OnError(Me, New CamErrorEventArgs(New TimeoutException("Nessun fotogramma dalla scheda analogica " & AnalogIndex), CameraName, 0))
                         perso = True
                         Disconnetti()
-                    ElseIf perso AndAlso camState.stato = enCamState.play Then
+                    ElseIf perso AndAlso _camState.stato = enCamState.play Then
                         perso = False
                         RaiseEvent OnLog(Me, New CamLogEventArgs(CameraName, "Fotogrammi ripresi", 0, False, EventLogEntryType.Information))
                     End If
@@ -182,13 +182,11 @@ Public Class AnalogCamLiveJ
     End Function
 
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Avvia()
     End Function
 
     Public Function StopRec() Implements ICameraIP.StopRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -204,7 +202,16 @@ Public Class AnalogCamLiveJ
 #End Region
 
 #Region "Properties"
+    Private _camState As CamStateStruct
+    Private ReadOnly _rec As New Registrazione(Me)
     Public Property camState As CamStateStruct Implements ICameraIP.camState
+        Get
+            Return _rec.Stato(_camState)
+        End Get
+        Set(ByVal value As CamStateStruct)
+            _camState = value
+        End Set
+    End Property
     Public Property TextEnable As Boolean Implements ICameraIP.TextEnable
     Public Property Altro As Object Implements ICameraIP.Altro
     Public Property RECORDING_ID As Guid Implements ICameraIP.RECORDING_ID
@@ -293,6 +300,7 @@ Public Class AnalogCamLiveJ
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         SyncLock conLock
             disposedValue = True
             Disconnetti()

@@ -28,6 +28,7 @@ Public Class DorriraIPCamera
     Private _row As DataRow
     Private _altro As Object
     Private _camState As New CamStateStruct(enCamState.disconnesso, FRAMERATE, 1000 / FRAMERATE, 0)
+    Private ReadOnly _rec As New Registrazione(Me)
     Private hLogon As IntPtr
     Private hPicture As IntPtr
     ''' <summary>
@@ -162,13 +163,11 @@ Public Class DorriraIPCamera
     End Function
 
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Avvia()
     End Function
 
     Public Function StopRec() As Object Implements ICameraIP.StopRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -187,7 +186,7 @@ Public Class DorriraIPCamera
 
     Public Property camState() As CamStateStruct Implements ICameraIP.camState
         Get
-            Return _camState
+            Return _rec.Stato(_camState)
         End Get
         Set(ByVal value As CamStateStruct)
             _camState = value
@@ -276,6 +275,7 @@ Public Class DorriraIPCamera
     ''' Stops Avvia, which closes the picture channel and logs off.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         fine.Set()
         If lettore IsNot Nothing AndAlso lettore IsNot Thread.CurrentThread Then lettore.Join(5000)
         SyncLock blocco

@@ -24,6 +24,7 @@ Public Class MJpegCameraJ
     Private _row As DataRow
     Private _altro As Object
     Private _stato As New CamStateStruct(enCamState.disconnesso, 0, 0, 0)
+    Private ReadOnly _rec As New Registrazione(Me)
     Private _textEnable As Boolean = True
     Private _recordingID As Guid
     Private _showOrigSize, _inCiclico As Boolean
@@ -173,7 +174,7 @@ Public Class MJpegCameraJ
             End If
             If size.Width = 0 OrElse size.Height = 0 Then size = _fotogramma.Size
             Dim testo As String = If(_textEnable, CameraName & " " & Now.ToString("dd/MM/yyyy HH:mm:ss"), String.Empty)
-            Return Utility.ResizeImageGDI(_fotogramma, size.Width, size.Height, testo, Utility.GetRes(_stato.stato), String.Empty)
+            Return Utility.ResizeImageGDI(_fotogramma, size.Width, size.Height, testo, Utility.GetRes(camState.stato), String.Empty)
         End SyncLock
     End Function
 
@@ -202,13 +203,11 @@ Public Class MJpegCameraJ
     End Function
 
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Avvia()
     End Function
 
     Public Function StopRec() As Object Implements ICameraIP.StopRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -229,7 +228,7 @@ Public Class MJpegCameraJ
 #Region "Properties"
     Public Property camState() As CamStateStruct Implements ICameraIP.camState
         Get
-            Return _stato
+            Return _rec.Stato(_stato)
         End Get
         Set(ByVal value As CamStateStruct)
             _stato = value
@@ -347,6 +346,7 @@ Public Class MJpegCameraJ
     ''' Stops Avvia's loop and closes the stream.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         _disposed = True
         Chiudi()
         SyncLock _blocco

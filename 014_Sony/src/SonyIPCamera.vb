@@ -29,6 +29,7 @@ Public Class SonyIPCamera
     Private _row As DataRow
     Private _altro As Object
     Private _camState As New CamStateStruct(enCamState.disconnesso, FRAMERATE, 1000 / FRAMERATE, 0)
+    Private ReadOnly _rec As New Registrazione(Me)
     Private handle As Integer
     Private buffer As IntPtr
     Private lunghezza As UInteger
@@ -178,13 +179,11 @@ Public Class SonyIPCamera
     End Function
 
     Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Avvia()
     End Function
 
     Public Function StopRec() As Object Implements ICameraIP.StopRec
-        ' joined to the shared recording path by issue [E]
-        Return False
+        Return _rec.Ferma()
     End Function
 
     Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
@@ -203,7 +202,7 @@ Public Class SonyIPCamera
 
     Public Property camState() As CamStateStruct Implements ICameraIP.camState
         Get
-            Return _camState
+            Return _rec.Stato(_camState)
         End Get
         Set(ByVal value As CamStateStruct)
             _camState = value
@@ -292,6 +291,7 @@ Public Class SonyIPCamera
     ''' Stops Avvia, which stops and closes the stream.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        _rec.Ferma()
         fine.Set()
         If lettore IsNot Nothing AndAlso lettore IsNot Thread.CurrentThread Then lettore.Join(5000)
         SyncLock blocco
