@@ -73,9 +73,12 @@ Public Class RegistrazioniTests
         Dim riga = Registra(4000)
         Dim play = "jpeg?sID=pb&ris=320x240&play=" & riga("RECORDING_ID").ToString
         Testo(play & "&cmd=8")
-        Threading.Thread.Sleep(800)
         Dim primo, secondo As Bitmap
-        primo = Immagine(play)
+        Dim limite = Now.AddSeconds(10)
+        Do
+            Threading.Thread.Sleep(200)
+            primo = Immagine(play)
+        Loop While primo.GetPixel(300, 220).G <= 40 AndAlso Now < limite
         Threading.Thread.Sleep(600)
         secondo = Immagine(play)
         Assert.Equal(New Size(320, 240), primo.Size)
@@ -105,7 +108,8 @@ Public Class RegistrazioniTests
     End Sub
 
     <Fact>
-    Public Sub SorveglianzaDiscoCancellaPrimaLaPiuVecchiaConLaSuaRiga()
+    Public Sub SorveglianzaDiscoCancellaLaCodaEPrimaLaPiuVecchiaConLeRighe()
+        Dim inCoda = Registra(1500)
         Dim vecchia = Registra(1500)
         Threading.Thread.Sleep(300)
         Dim nuova = Registra(1500)
@@ -114,12 +118,23 @@ Public Class RegistrazioniTests
         Dim vsd = IpCameraInit.vsd
         Dim minimo = GetType(VerificaSpazioDisco).GetField("_minSpace", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim vecchioMinimo = minimo.GetValue(vsd)
-        ' less free space than asked: one tick of the program's watcher
+        ' one tick of the program's watcher, asking for spazio bytes free
+        Dim tick = Sub(spazio As Long)
+                       minimo.SetValue(vsd, spazio)
+                       Dim m = GetType(VerificaSpazioDisco).GetMethod("tCheck_Elapsed", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       Threading.Tasks.Task.Run(Sub() m.Invoke(vsd, {Nothing, Nothing})).Wait()
+                   End Sub
+        Dim Righe = Function(r As DataRow) CamereManager.GetRecording(CType(r("RECORDING_ID"), Guid)).Tables(0).Rows.Count
         AddHandler vsd.OnDelete, gestore
-        minimo.SetValue(vsd, Long.MaxValue)
         Try
-            Dim tick = GetType(VerificaSpazioDisco).GetMethod("tCheck_Elapsed", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Threading.Tasks.Task.Run(Sub() tick.Invoke(vsd, {Nothing, Nothing})).Wait()
+            ' queued rows go with their files on any tick
+            SVGlobali.DelRecs.Add(CamereManager.GetDelRecs(Demo, CDate(inCoda("STARTTIME"))).Tables(0).Rows)
+            tick(0)
+            Assert.False(File.Exists(CStr(inCoda("FILELOCATION"))))
+            Assert.Equal(0, Righe(inCoda))
+            Assert.True(File.Exists(CStr(vecchia("FILELOCATION"))))
+            ' less free space than asked: files go oldest first
+            tick(Long.MaxValue)
         Finally
             minimo.SetValue(vsd, vecchioMinimo)
             RemoveHandler vsd.OnDelete, gestore
@@ -127,7 +142,7 @@ Public Class RegistrazioniTests
         Dim v = cancellati.IndexOf(CStr(vecchia("FILELOCATION"))), n = cancellati.IndexOf(CStr(nuova("FILELOCATION")))
         Assert.True(v >= 0 AndAlso v < n)
         Assert.False(File.Exists(CStr(vecchia("FILELOCATION"))))
-        Assert.Equal(0, CamereManager.GetRecording(CType(vecchia("RECORDING_ID"), Guid)).Tables(0).Rows.Count)
-        Assert.Equal(0, CamereManager.GetRecording(CType(nuova("RECORDING_ID"), Guid)).Tables(0).Rows.Count)
+        Assert.Equal(0, Righe(vecchia))
+        Assert.Equal(0, Righe(nuova))
     End Sub
 End Class
