@@ -65,6 +65,7 @@ Public Class Registrazione
         Dim writer As AVIWriter = Nothing
         Dim idx As StreamWriter = Nothing
         Dim fileRec As String = String.Empty
+        Dim idRec As Guid
         Dim dimensione As Size
         Dim inizio, ultimo As Date
         Dim separatore As String = String.Empty
@@ -80,7 +81,8 @@ Public Class Registrazione
                             Dim cartella As String = Path.GetFullPath(CStr(Imposta.Item("RecDirectory")))
                             Directory.CreateDirectory(cartella)
                             inizio = ultimo
-                            _cam.RECORDING_ID = Guid.NewGuid
+                            idRec = Guid.NewGuid
+                            _cam.RECORDING_ID = idRec
                             fileRec = Path.Combine(cartella, String.Format("{0}_{1:yyyyMMdd-HHmmssff}.avi", _cam.CameraID, inizio))
                             dimensione = img.Size
                             writer = New AVIWriter(SVGlobali.codec) With {.Quality = 90, .FrameRate = 1000 \ tRecms}
@@ -105,7 +107,7 @@ Public Class Registrazione
                         Catch ex As Exception
                         End Try
                         If durata > 0 AndAlso (ultimo - inizio).TotalMinutes >= durata Then
-                            Chiudi(writer, idx, fileRec, inizio, ultimo)
+                            Chiudi(writer, idx, fileRec, idRec, inizio, ultimo)
                             writer = Nothing
                         End If
                     End If
@@ -115,14 +117,14 @@ Public Class Registrazione
             End Try
             Thread.Sleep(CInt(Math.Max(tRecms - sw.ElapsedMilliseconds, 1L)))
         End While
-        If writer IsNot Nothing Then Chiudi(writer, idx, fileRec, inizio, ultimo)
+        If writer IsNot Nothing Then Chiudi(writer, idx, fileRec, idRec, inizio, ultimo)
     End Sub
 
-    Private Sub Chiudi(ByVal writer As AVIWriter, ByVal idx As StreamWriter, ByVal fileRec As String, ByVal inizio As Date, ByVal fine As Date)
+    Private Sub Chiudi(ByVal writer As AVIWriter, ByVal idx As StreamWriter, ByVal fileRec As String, ByVal idRec As Guid, ByVal inizio As Date, ByVal fine As Date)
         Try
             writer.Close()
             idx.Close()
-            CamereManager.InsertRecording(New Hashtable From {{"RECORDING_ID", _cam.RECORDING_ID}, {"CAMERA_ID", _cam.CameraID}, {"STARTTIME", inizio}, {"ENDTIME", fine}, {"CREATEDATETIME", Now}, {"FILELOCATION", fileRec}, {"EVENT_ID", 0}})
+            CamereManager.InsertRecording(New Hashtable From {{"RECORDING_ID", idRec}, {"CAMERA_ID", _cam.CameraID}, {"STARTTIME", inizio}, {"ENDTIME", fine}, {"CREATEDATETIME", Now}, {"FILELOCATION", fileRec}, {"EVENT_ID", 0}})
         Catch ex As Exception
             Globali.ShowInLog("Registrazione-Chiudi() " & fileRec, ex, "Sistema", "Registrazione")
         End Try
