@@ -19,6 +19,11 @@ Public Class TransparentDBControl
         End Get
     End Property
 
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        Trasparenza.DisegnaSotto(Me, e, AddressOf InvokePaintBackground, AddressOf InvokePaint)
+        MyBase.OnPaint(e)
+    End Sub
+
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
     End Sub
 End Class
