@@ -29,13 +29,14 @@ namespace Microsoft.DirectX.Direct3D
         /// <summary>The pixels of one level and face: Width x Height halved per level, 4 bytes each.</summary>
         internal static byte[][] Levels(int width, int height, int count)
         {
-            var levels = new List<byte[]>();
-            do
+            // count 0 asks for the whole chain, down to 1 x 1.
+            var levels = new List<byte[]> { new byte[width * height * 4] };
+            while (count == 0 ? width > 1 || height > 1 : levels.Count < count)
             {
-                levels.Add(new byte[width * height * 4]);
                 width = Math.Max(1, width / 2);
                 height = Math.Max(1, height / 2);
-            } while (levels.Count < count || (count == 0 && (width > 1 || height > 1)));
+                levels.Add(new byte[width * height * 4]);
+            }
             return levels.ToArray();
         }
 
