@@ -106,7 +106,7 @@ Partial Public Class HttpCameraListener
 			ElseIf qs("videoFormat") IsNot Nothing Then
 				setAnalogVideoFormat(camid, CStrI(qs("videoFormat")))
 			ElseIf qs("bck") IsNot Nothing Then
-				Backup.CreateBackup()
+				Backup.CreateBackupTh()
 			ElseIf qs("resetEmail") IsNot Nothing Then
 				Email.Reset()
 			Else

@@ -521,6 +521,7 @@ Public Class IpCameraInit
         binPath = p
 
         SVGlobali.ForceIPCamere = CNullS(Imposta.Item("ForceIPCamere"))
+        Dalvidor.DB.Globali.BackupFolder = CNullS(Imposta.Item("BackupFolder"))
         Avvia()
     End Sub
     Private Sub Avvia()

@@ -5,7 +5,8 @@
 // counts in DONE, and failures as ERROR tokens, so SqlClient throws SqlException. The data live in a
 // SQLite file through System.Data.SQLite; a new file gets the tables of Schema.sql (beside this
 // program). Only the T-SQL forms the project sends are translated: TOP, SCOPE_IDENTITY(), YEAR/MONTH/
-// DAY, IDENTITY keys, SET FMTONLY (FillSchema) and the log trim batch of VerDimSQLTable.
+// DAY, IDENTITY keys, SET FMTONLY (FillSchema), the log trim batch of VerDimSQLTable, and BACKUP/RESTORE
+// DATABASE ... TO/FROM DISK = @path (the SQLite file copied by SQLite's online backup, STATS messages).
 // Start by hand: mono SqlServer.exe <port> <database file>   (listens on 127.0.0.1 only)
 using System;
 using System.Collections.Generic;
@@ -277,8 +278,35 @@ namespace SqlServer
             return st;
         }
 
+        static readonly Regex Copia = new Regex(@"^\s*(BACKUP|RESTORE)\s+DATABASE\s+\S+\s+(?:TO|FROM)\s+DISK\s*=\s*(@\w+)(?:.*\bSTATS\s*=\s*(\d+))?", IC);
+
+        // BACKUP DATABASE x TO DISK = @path / RESTORE DATABASE x FROM DISK = @path [WITH ..., STATS = n]:
+        // the data file copied page by page into or out of the backup file, "n percent processed." as
+        // SQL Server reports it.
+        void CopiaDatabase(Match k, Dictionary<string, object> pars, Tokens t, byte done)
+        {
+            string path = Convert.ToString(pars[k.Groups[2].Value], Inv);
+            bool backup = k.Groups[1].Value.ToUpperInvariant() == "BACKUP";
+            int stats = k.Groups[3].Success ? int.Parse(k.Groups[3].Value) : 0, next = stats;
+            if (!backup && !File.Exists(path)) throw new FileNotFoundException("Cannot open backup device '" + path + "'. Operating system error 2.");
+            Action<int> stato = pct => { for (; stats > 0 && next <= pct; next += stats) t.Info(3211, next + " percent processed."); };
+            using (var file = new SQLiteConnection("Data Source=" + path))
+            {
+                file.Open();
+                (backup ? db : file).BackupDatabase(backup ? file : db, "main", "main", 1, (a, an, b, bn, pages, remaining, total, retry) =>
+                {
+                    stato((total - remaining) * 100 / total);
+                    return true;
+                }, 0);
+            }
+            stato(100);
+            t.Done(done, More, 0, 0);
+        }
+
         void Statement(string st, Dictionary<string, object> pars, Session s, Tokens t, byte done)
         {
+            var k = Copia.Match(st);
+            if (k.Success) { CopiaDatabase(k, pars, t, done); return; }
             var set = Regex.Match(st, @"^\s*SET\s+(\w+)\s+(ON|OFF)\s*$", IC);
             if (set.Success) // session options; FMTONLY ON (FillSchema) returns metadata and no rows
             {
@@ -413,14 +441,17 @@ namespace SqlServer
                 B(0xE3); U16(1 + nuovo.Length + vecchio.Length); B(type); Bytes(nuovo); Bytes(vecchio);
             }
 
-            public void Error(string message)
+            public void Error(string message) { Message(0xAA, 50000, 16, message); } // class 16: the statement failed
+            public void Info(int number, string message) { Message(0xAB, number, 0, message); }
+
+            void Message(byte token, int number, byte cls, string message)
             {
                 var e = new Tokens();
-                e.I32(50000); e.B(1); e.B(16); // number, state, class (16: the statement failed)
+                e.I32(number); e.B(1); e.B(cls); // number, state, class
                 message = message.Length > 4000 ? message.Substring(0, 4000) : message;
                 e.U16(message.Length); e.Bytes(Encoding.Unicode.GetBytes(message));
                 e.Bytes(BVarChar("SqlServer")); e.Bytes(BVarChar("")); e.I32(1);
-                B(0xAA); U16(e.Length); Bytes(e.ToArray());
+                B(token); U16(e.Length); Bytes(e.ToArray());
             }
         }
     }
