@@ -18,7 +18,10 @@ CREATE TABLE IF NOT EXISTS Log_Accessi (
     DateOut datetime
 );
 
+-- A client's server: the web server at SERVER_IP:HTTP_PORT (AccessoDatiHTTP, RecordiaHTTP).
 CREATE TABLE IF NOT EXISTS Server_Configuration (
     Server_ID INTEGER PRIMARY KEY,
-    Nome nvarchar(100)
+    Nome nvarchar(100),
+    SERVER_IP nvarchar(100),
+    HTTP_PORT int
 );
