@@ -18,10 +18,12 @@ CREATE TABLE IF NOT EXISTS Log_Accessi (
     DateOut datetime
 );
 
--- A client's server: the web server at SERVER_IP:HTTP_PORT (AccessoDatiHTTP, RecordiaHTTP).
 CREATE TABLE IF NOT EXISTS Server_Configuration (
     Server_ID INTEGER PRIMARY KEY,
-    Nome nvarchar(100),
-    SERVER_IP nvarchar(100),
-    HTTP_PORT int
+    Nome nvarchar(100)
 );
+
+-- A client's server: the web server at SERVER_IP:HTTP_PORT (AccessoDatiHTTP, RecordiaHTTP). A file
+-- that has them already fails these two, which AccessoDatiLoc skips.
+ALTER TABLE Server_Configuration ADD COLUMN SERVER_IP nvarchar(100);
+ALTER TABLE Server_Configuration ADD COLUMN HTTP_PORT int;
