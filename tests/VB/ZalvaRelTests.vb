@@ -73,9 +73,12 @@ Public Class ZalvaRelTests
     <Fact>
     Public Sub TelecameraIrraggiungibileDaErrore()
         Dim immagini As New ManualResetEvent(False), errori As New ManualResetEvent(False)
-        Using cam = Telecamera("telecamera.invalida", immagini, errori)
+        Using cam = Telecamera("127.0.0.1", immagini, errori)
+            Assert.True(immagini.WaitOne(5000))
+            ' The camera moved to an address that does not answer: restarted, it reports the loss
+            cam.CameraRow("SERVER_IP") = "telecamera.invalida"
+            cam.Riavvia()
             Assert.True(errori.WaitOne(5000))
-            Assert.False(immagini.WaitOne(0))
             Assert.Equal(enCamState.disconnesso, cam.camState.stato)
         End Using
     End Sub
