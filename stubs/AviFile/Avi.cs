@@ -11,8 +11,12 @@ using System.Drawing.Imaging;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Text;
 using System.Threading;
+
+// The FFmpeg stand-in reads the same files' packets through VideoStream.Dati.
+[assembly: InternalsVisibleTo("Tao.FFmpeg")]
 
 namespace AForge.Video.VFW
 {
@@ -222,16 +226,20 @@ namespace AviFile
         /// <summary>The picture of frame position (0 is the first), a new bitmap the caller owns.</summary>
         public Bitmap GetBitmap(int position)
         {
-            byte[] dati;
-            lock (r)
-            {
-                r.BaseStream.Position = posizioni[position];
-                dati = r.ReadBytes(lunghezze[position]);
-            }
-            using (var ms = new MemoryStream(dati))
+            using (var ms = new MemoryStream(Dati(position)))
             using (var img = Image.FromStream(ms))
             {
                 return new Bitmap(img);
+            }
+        }
+
+        /// <summary>The JPEG picture of frame position as stored in its chunk.</summary>
+        internal byte[] Dati(int position)
+        {
+            lock (r)
+            {
+                r.BaseStream.Position = posizioni[position];
+                return r.ReadBytes(lunghezze[position]);
             }
         }
 
