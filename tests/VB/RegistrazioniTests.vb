@@ -145,4 +145,63 @@ Public Class RegistrazioniTests
         Assert.Equal(0, Righe(vecchia))
         Assert.Equal(0, Righe(nuova))
     End Sub
+
+    <Fact>
+    Public Sub PlaybackLocaleDecodificaIFotogrammiEArrivaAllaFine()
+        Dim riga = Registra(3000)
+        Dim finito As New Threading.ManualResetEvent(False)
+        Using pb As New Playback(True)
+            AddHandler pb.OnFilePlayComplete, Sub(s) finito.Set()
+            pb.BeginTime = CDate(riga("STARTTIME"))
+            Assert.True(pb.Play(CStr(riga("FILELOCATION")), CType(riga("RECORDING_ID"), Guid), "Demo"))
+            Dim primo As Bitmap, limite = Now.AddSeconds(10)
+            Do
+                Threading.Thread.Sleep(100)
+                primo = pb.LeggiImmagine(New Size(320, 240))
+            Loop While primo.GetPixel(300, 220).G <= 40 AndAlso Now < limite
+            Threading.Thread.Sleep(600)
+            ' decoded frames of the Demo camera (its gradient, not the black picture), moving on
+            Assert.True(primo.GetPixel(300, 220).G > 40)
+            Assert.NotEqual(New Utility().BmpToByte(primo), New Utility().BmpToByte(pb.LeggiImmagine(New Size(320, 240))))
+            ' the packets too, for getFrame: the recorded JPEG pictures
+            Using jpeg As New Bitmap(New MemoryStream(pb.getFrame(0, Guid.Empty).Frame))
+                Assert.Equal(New Size(640, 480), jpeg.Size)
+            End Using
+            pb.Pause()
+            Threading.Thread.Sleep(300)
+            Dim fermo = pb.CurrentPosition
+            Assert.True(pb.StepAvanti())
+            Assert.Equal(fermo + 1, pb.CurrentPosition)
+            pb.SetPlayRate(8)
+            pb.Play("", Guid.Empty)
+            Assert.True(finito.WaitOne(10000))
+            Assert.Equal(enPlayState.disconnesso, pb.PlayState.stato)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EsportazioneConNomeEOraNeiFotogrammi()
+        Dim riga = Registra(2000)
+        Dim avi = CStr(riga("FILELOCATION"))
+        Dim chiuso As New Threading.ManualResetEvent(False)
+        Dim rv As New RecodingVideo(avi, "Cortile", 0, 0, CDate(riga("STARTTIME")), String.Empty)
+        AddHandler rv.Disposing, Sub(s, e) chiuso.Set()
+        rv.Avvia()
+        Assert.True(chiuso.WaitOne(20000))
+        ' the writer closes the file on its next pass
+        Threading.Thread.Sleep(1000)
+        Assert.Equal(Path.GetDirectoryName(avi), Path.GetDirectoryName(rv.NewFileName))
+        Assert.EndsWith("W.avi", rv.NewFileName)
+        Dim sorgente = New AviFile.AviManager(avi, True), esportato = New AviFile.AviManager(rv.NewFileName, True)
+        Dim video = esportato.GetVideoStream()
+        Assert.InRange(video.CountFrames, 10, 24)
+        Using prima = sorgente.GetVideoStream().GetBitmap(0), dopo = video.GetBitmap(video.CountFrames \ 2)
+            Assert.Equal(prima.Size, dopo.Size)
+            ' white letters at the bottom left that the recorded frame lacks
+            Assert.Throws(Of Sdk.TrueException)(Sub() SorgenteVideoTests.VerificaDidascalia(prima))
+            SorgenteVideoTests.VerificaDidascalia(dopo)
+        End Using
+        sorgente.Close()
+        esportato.Close()
+    End Sub
 End Class

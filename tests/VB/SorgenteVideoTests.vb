@@ -126,7 +126,7 @@ Public Class SorgenteVideoTests
     ''' <summary>
     ''' The caption at the bottom left: white letters outlined in black over the frame.
     ''' </summary>
-    Private Shared Sub VerificaDidascalia(ByVal bmp As Bitmap)
+    Friend Shared Sub VerificaDidascalia(ByVal bmp As Bitmap)
         Dim bianchi, neri As Integer
         For y As Integer = bmp.Height - 25 To bmp.Height - 1
             For x As Integer = 0 To 60
