@@ -23,7 +23,7 @@ Public Class AccessoDatiHTTP
             InvioRichiestaDati(cmd, psw).GetResponse().Close()
             Return True
         Catch ex As Exception
-            ShowInLog("AccessoDatiHTTP-InvioComando: " & cmd, ex, "Sistema", "Recordia")
+            ShowInLog("AccessoDatiHTTP-InvioComando: " & cmd, ex, "Sistema", "Dalvidor.DB")
         End Try
         Return False
     End Function
@@ -37,7 +37,7 @@ Public Class AccessoDatiHTTP
             End Using
             Return True
         Catch ex As Exception
-            ShowInLog("AccessoDatiHTTP-InvioComandoPOST: " & cmd, ex, "Sistema", "Recordia")
+            ShowInLog("AccessoDatiHTTP-InvioComandoPOST: " & cmd, ex, "Sistema", "Dalvidor.DB")
         End Try
         Return False
     End Function
@@ -58,7 +58,7 @@ Public Class AccessoDatiHTTP
                 Return sr.ReadToEnd
             End Using
         Catch ex As Exception
-            ShowInLog("AccessoDatiHTTP-InvioRichiestaValori: " & cmd, ex, "Sistema", "Recordia")
+            ShowInLog("AccessoDatiHTTP-InvioRichiestaValori: " & cmd, ex, "Sistema", "Dalvidor.DB")
         End Try
         Return String.Empty
     End Function
@@ -71,7 +71,7 @@ Public Class AccessoDatiHTTP
             End Using
             Return True
         Catch ex As Exception
-            ShowInLog("AccessoDatiHTTP-UploadFile: " & fpath, ex, "Sistema", "Recordia")
+            ShowInLog("AccessoDatiHTTP-UploadFile: " & fpath, ex, "Sistema", "Dalvidor.DB")
         End Try
         Return False
     End Function
