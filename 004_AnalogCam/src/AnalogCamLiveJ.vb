@@ -212,7 +212,7 @@ Public Class AnalogCamLiveJ
             _camState = value
         End Set
     End Property
-    Public Property TextEnable As Boolean Implements ICameraIP.TextEnable
+    Public Property TextEnable As Boolean = True Implements ICameraIP.TextEnable
     Public Property Altro As Object Implements ICameraIP.Altro
     Public Property RECORDING_ID As Guid Implements ICameraIP.RECORDING_ID
     Public Property ShowOrigSize As Boolean Implements ICameraIP.ShowOrigSize
