@@ -6,6 +6,7 @@ Imports AForge.Video.DirectShow
 Imports Dalvidor.DB
 Imports Dalvidor.SorgenteVideo
 
+<Collection("Analogiche")>
 Public Class AnalogCamTests
     ' One capture card for the stand-in, crossbar on: the provider puts one camera on each of its inputs.
     Private Function CamereSuUnaScheda(ByVal provider As AnalogCamProvider, ByVal n As Integer) As List(Of ICameraIP)
@@ -23,7 +24,7 @@ Public Class AnalogCamTests
         Return res
     End Function
 
-    Private Shared Sub Impostazione(ByVal campo As String, ByVal valore As Object)
+    Friend Shared Sub Impostazione(ByVal campo As String, ByVal valore As Object)
         CType(GetType(Imposta).GetField("ds", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), DataSet).Tables(0).Rows(0)(campo) = valore
     End Sub
 

@@ -9,7 +9,7 @@ Friend Module ServerDiProva
     Private ReadOnly blocco As New Object
     Private server As Object
 
-    Sub Avvia()
+    Sub Avvia(Optional ByVal dati As String = "DatiProva.db")
         SyncLock blocco
             If server Is Nothing Then
                 Dim libera As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -18,8 +18,8 @@ Friend Module ServerDiProva
                 libera.Stop()
                 Dim cs As New SqlConnectionStringBuilder(CStr(Imposta.Item("ConnectionString"))) With {.DataSource = "127.0.0.1," & porta}
                 AccessoDati.cs = cs.ConnectionString
-                If File.Exists("DatiProva.db") Then File.Delete("DatiProva.db")
-                server = SqlServer.TdsServer.Start(porta, "DatiProva.db")
+                If File.Exists(dati) Then File.Delete(dati)
+                server = SqlServer.TdsServer.Start(porta, dati)
             End If
         End SyncLock
     End Sub
