@@ -10,194 +10,109 @@ Imports Dalvidor.SorgenteVideo
 ''' the server is lost it raises OnError once and asks again every RITENTA ms.
 ''' </summary>
 Public Class RecordiaHTTP
-    Implements ICameraIP
+    Inherits TelecameraBase
 
     Private Const RITENTA As Integer = 2000
 
-    Public Event OnError(ByVal sender As Object, ByVal e As CamErrorEventArgs) Implements ICameraIP.OnError
-    Public Event OnLog(ByVal sender As Object, ByVal e As CamLogEventArgs) Implements ICameraIP.OnLog
-    Public Event OnImgCallback(ByVal sender As Object, ByVal e As ImgCallbackEventArgs) Implements ICameraIP.OnImgCallback
-    Public Event OnChangeState(ByVal sender As Object, ByVal e As CamCambiaStatoEventArgs) Implements ICameraIP.OnChangeState
-
-    Private _index As Integer
-    Private _stato As New CamStateStruct(enCamState.disconnessoS, 0, 0, 0)
-    Private ReadOnly _blocco As New Object
-    Private _fotogramma As Bitmap
-    Private _jpeg As Byte()
-    Private _ultimo As DateTime
     Private _ris As New Size(640, 480)
     Private ReadOnly _nconn As String = Guid.NewGuid.ToString("N")
     Private ReadOnly _attesa As New AutoResetEvent(False)
     Private _disposed As Boolean
 
     Public Sub New(ByVal index As Integer, ByVal row As DataRow)
-        _index = index
-        CameraRow = row
+        MyBase.New(index, row, Nothing)
+        _camState = New CamStateStruct(enCamState.disconnessoS, 0, 0, 0)
     End Sub
 
-    Public Sub Avvia() Implements ICameraIP.Avvia
+    Public Overrides Sub Avvia()
         Dim inErrore As Boolean = False
         Do Until _disposed
             Try
                 Dim richiesta As Net.HttpWebRequest = AccDatiHTTP.InvioRichiestaDati(String.Format("jpeg?camid={0}&ris={1}x{2}&nconn={3}", CameraID, _ris.Width, _ris.Height, _nconn))
                 Using risposta As Net.WebResponse = richiesta.GetResponse(), ms As New MemoryStream
                     risposta.GetResponseStream.CopyTo(ms)
-                    NuovoFotogramma(ms.ToArray)
+                    NuovoJpeg(ms.ToArray)
                 End Using
-                If inErrore Then RaiseEvent OnLog(Me, New CamLogEventArgs("RecordiaHTTP-Avvia", CameraName & ": collegata al server", 0, False, EventLogEntryType.Information))
+                If inErrore Then SollevaOnLog(New CamLogEventArgs("RecordiaHTTP-Avvia", CameraName & ": collegata al server", 0, False, EventLogEntryType.Information))
                 inErrore = False
                 _attesa.WaitOne(CInt(msIpCameraRefresh))
             Catch ex As Exception
                 CambiaStato(enCamState.disconnesso)
                 If Not _disposed AndAlso Not inErrore Then
                     inErrore = True
-                    RaiseEvent OnError(Me, New CamErrorEventArgs(ex, "RecordiaHTTP-Avvia", 0))
+                    SollevaOnError(New CamErrorEventArgs(ex, "RecordiaHTTP-Avvia", 0))
                 End If
                 _attesa.WaitOne(RITENTA)
             End Try
         Loop
     End Sub
 
-    Private Sub NuovoFotogramma(ByVal jpeg As Byte())
-        Dim bmp As Bitmap
-        Using ms As New MemoryStream(jpeg), img As Image = Image.FromStream(ms)
-            bmp = New Bitmap(img)
-        End Using
-        Dim ora As DateTime = Now
-        SyncLock _blocco
-            If _fotogramma IsNot Nothing Then _fotogramma.Dispose()
-            _fotogramma = bmp
-            _jpeg = jpeg
-            _stato.msFrameEvery = (ora - _ultimo).TotalMilliseconds
-            _stato.framerate = CInt(1000 / _stato.msFrameEvery)
-            _stato.ImmLength = jpeg.Length
-            _ultimo = ora
-        End SyncLock
-        CambiaStato(enCamState.play)
-        RaiseEvent OnImgCallback(Me, New ImgCallbackEventArgs)
+    ''' <summary>
+    ''' The server's state (a frame received is its play) becomes this camera's by SetFromRemoteState.
+    ''' </summary>
+    Protected Overrides Sub CambiaStato(ByVal statoServer As enCamState)
+        MyBase.CambiaStato(SVGlobali.SetFromRemoteState(statoServer, _camState.stato))
     End Sub
 
-    Private Sub CambiaStato(ByVal statoServer As enCamState)
-        Dim stato As enCamState = SVGlobali.SetFromRemoteState(statoServer, _stato.stato)
-        If _stato.stato = stato Then Return
-        _stato.stato = stato
-        RaiseEvent OnChangeState(Me, New CamCambiaStatoEventArgs(CameraID, CameraName, stato))
-    End Sub
-
-    Public Sub Riavvia() Implements ICameraIP.Riavvia
+    Public Overrides Sub Riavvia()
         _attesa.Set()
     End Sub
-    Public Function LeggiImmagine() As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine() As Bitmap
         Return LeggiImmagine(Size.Empty)
     End Function
     ''' <summary>
     ''' The latest frame at size (asked of the server from then on), or the error picture while the
     ''' server is lost.
     ''' </summary>
-    Public Function LeggiImmagine(ByVal size As Size) As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine(ByVal size As Size) As Bitmap
         SyncLock _blocco
             If size.Width > 0 AndAlso size.Height > 0 Then _ris = size Else size = _ris
-            If _fotogramma Is Nothing OrElse (_stato.stato And enCamState.disconnessoS) = enCamState.disconnessoS Then Return Utility.create_BMP(size)
-            Return New Bitmap(_fotogramma, size)
+            If _immagine Is Nothing OrElse (_camState.stato And enCamState.disconnessoS) = enCamState.disconnessoS Then Return Utility.create_BMP(size)
+            Return New Bitmap(_immagine, size)
         End SyncLock
     End Function
-    Public Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame Implements ICameraIP.getFrame
-        SyncLock _blocco
-            If _fotogramma Is Nothing Then Return New SVGlobali.VideoFrame
-            Return New SVGlobali.VideoFrame(_jpeg, _fotogramma.Width, _fotogramma.Height, _ultimo.ToFileTime, serie)
-        End SyncLock
-    End Function
-    Public Function DrawFrame(ByVal g As IntPtr, ByVal dimens As Size) As Boolean Implements ICameraIP.DrawFrame
-        Return False
-    End Function
-    Public Function GetPnlSett() As Control Implements ICameraIP.GetPnlSett
-        Return Nothing
+    Public Overrides Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame
+        Return FotogrammaJpeg(serie)
     End Function
     ''' <summary>
     ''' A ZalvaRel camera's panel without a camera handle: its commands go to the server (ServerData).
     ''' </summary>
-    Public Function GetPnlPTZ() As Control Implements ICameraIP.GetPnlPTZ
+    Public Overrides Function GetPnlPTZ() As Control
         If SVGlobali.vp Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(CNullS(CameraRow("PRODUCT_ID")), "^(acm|acd|tcm|tcd)", Text.RegularExpressions.RegexOptions.IgnoreCase) Then Return Nothing
         Return SVGlobali.vp.GetPnlPTZ(Nothing, CameraRow)
     End Function
-    Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
+    ''' <summary>
+    ''' The server records; this camera does not, so its state never carries the rec flag.
+    ''' </summary>
+    Public Overrides Function AvviaRec() As Boolean
         Return False
     End Function
-    Public Function StopRec() As Object Implements ICameraIP.StopRec
+    Public Overrides Function StopRec() As Object
         Return Nothing
     End Function
-    Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
+    Public Overrides Function AvviaLive() As Boolean
         Return False
     End Function
-    Public Function StopLive() As Boolean Implements ICameraIP.StopLive
+    Public Overrides Function StopLive() As Boolean
         Return False
     End Function
-    Public Sub ShowPropWindow() Implements ICameraIP.ShowPropWindow
-    End Sub
-    Public Sub Comando(ByVal cmd As Object) Implements ICameraIP.Comando
-    End Sub
-
-    Public Property camState() As CamStateStruct Implements ICameraIP.camState
-        Get
-            Return _stato
-        End Get
-        Set(ByVal value As CamStateStruct)
-            _stato = value
-        End Set
-    End Property
-    Public ReadOnly Property CameraName() As String Implements ICameraIP.CameraName
-        Get
-            Return CNullS(CameraRow("CAMERA_NAME"))
-        End Get
-    End Property
-    Public ReadOnly Property CameraID() As Integer Implements ICameraIP.CameraID
-        Get
-            Return CNullI(CameraRow("CAMERA_ID"))
-        End Get
-    End Property
-    Public Property CameraRow() As DataRow Implements ICameraIP.CameraRow
-    Public Property TextEnable() As Boolean Implements ICameraIP.TextEnable
-    Public Property Altro() As Object Implements ICameraIP.Altro
-    Public ReadOnly Property Index() As Integer Implements ICameraIP.Index
-        Get
-            Return _index
-        End Get
-    End Property
-    Public Property RECORDING_ID() As Guid Implements ICameraIP.RECORDING_ID
-    Public Property ShowOrigSize() As Boolean Implements ICameraIP.ShowOrigSize
-    Public ReadOnly Property Width() As Integer Implements ICameraIP.Width
+    Public Overrides ReadOnly Property Width() As Integer
         Get
             Return _ris.Width
         End Get
     End Property
-    Public ReadOnly Property Height() As Integer Implements ICameraIP.Height
+    Public Overrides ReadOnly Property Height() As Integer
         Get
             Return _ris.Height
         End Get
     End Property
-    Public ReadOnly Property CodecID() As Integer Implements ICameraIP.CodecID
-        Get
-            Return 0
-        End Get
-    End Property
-    Public ReadOnly Property MAC_IP() As String Implements ICameraIP.MAC_IP
+    Public Overrides ReadOnly Property MAC_IP() As String
         Get
             Return String.Empty
         End Get
     End Property
-    Public Property inCiclico() As Boolean Implements ICameraIP.inCiclico
-    Public ReadOnly Property Caratteristiche() As CaratteristicheStruct Implements ICameraIP.Caratteristiche
-        Get
-            Return New CaratteristicheStruct(CNullS(CameraRow("PRODUCT_ID")))
-        End Get
-    End Property
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Arresta()
         _disposed = True
         _attesa.Set()
-        SyncLock _blocco
-            If _fotogramma IsNot Nothing Then _fotogramma.Dispose()
-            _fotogramma = Nothing
-        End SyncLock
     End Sub
 End Class

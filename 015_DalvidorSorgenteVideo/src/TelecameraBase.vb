@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Dalvidor.DB.TypeCheck
 
 ''' <summary>
@@ -5,7 +6,8 @@ Imports Dalvidor.DB.TypeCheck
 ''' the Solleva* helpers), the camera row and the values read from it, the state (CambiaStato raises
 ''' OnChangeState on a change) with the rec flag of the shared Registrazione, the recording, and the
 ''' latest picture of the cameras that keep it as a Bitmap (_immagine under _blocco, released by
-''' Dispose after Arresta). A camera overrides what it does otherwise.
+''' Dispose after Arresta; NuovoJpeg and FotogrammaJpeg for those that receive JPEG pictures). A
+''' camera overrides what it does otherwise.
 ''' </summary>
 Public MustInherit Class TelecameraBase
     Implements ICameraIP
@@ -18,6 +20,8 @@ Public MustInherit Class TelecameraBase
     Protected _camState As CamStateStruct
     Protected ReadOnly _blocco As New Object
     Protected _immagine As Bitmap
+    Private _jpeg As Byte()
+    Private _ultimo As DateTime
     Private ReadOnly _rec As Registrazione
     Private ReadOnly _index As Integer
 
@@ -45,6 +49,39 @@ Public MustInherit Class TelecameraBase
         _camState.stato = stato
         RaiseEvent OnChangeState(Me, New CamCambiaStatoEventArgs(CameraID, CameraName, stato))
     End Sub
+
+    ''' <summary>
+    ''' A JPEG picture received: decoded into _immagine, kept with its time for FotogrammaJpeg, its
+    ''' rate into camState, then the play state and OnImgCallback.
+    ''' </summary>
+    Protected Sub NuovoJpeg(ByVal jpeg As Byte())
+        Dim bmp As Bitmap
+        Using ms As New MemoryStream(jpeg), img As Image = Image.FromStream(ms)
+            bmp = New Bitmap(img)
+        End Using
+        Dim ora As DateTime = Now
+        SyncLock _blocco
+            If _immagine IsNot Nothing Then _immagine.Dispose()
+            _immagine = bmp
+            _jpeg = jpeg
+            _camState.msFrameEvery = (ora - _ultimo).TotalMilliseconds
+            _camState.framerate = CInt(1000 / _camState.msFrameEvery)
+            _camState.ImmLength = jpeg.Length
+            _ultimo = ora
+        End SyncLock
+        CambiaStato(enCamState.play)
+        SollevaOnImgCallback()
+    End Sub
+
+    ''' <summary>
+    ''' The latest JPEG as received, an empty frame before the first.
+    ''' </summary>
+    Protected Function FotogrammaJpeg(ByVal serie As Guid) As SVGlobali.VideoFrame
+        SyncLock _blocco
+            If _immagine Is Nothing Then Return New SVGlobali.VideoFrame
+            Return New SVGlobali.VideoFrame(_jpeg, _immagine.Width, _immagine.Height, _ultimo.ToFileTime, serie)
+        End SyncLock
+    End Function
 
 #Region "Main"
     Public MustOverride Sub Avvia() Implements ICameraIP.Avvia
