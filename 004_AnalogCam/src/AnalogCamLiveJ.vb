@@ -9,7 +9,7 @@ Imports Dalvidor.SorgenteVideo
 ''' SubAnalogIndex is -1. Avvia keeps the source connected until Dispose.
 ''' </summary>
 Public Class AnalogCamLiveJ
-    Implements ICameraIP
+    Inherits TelecameraBase
 
     ''' <summary>Frame size asked of every capture card; the video-format command changes it.</summary>
     Public Shared _vSize As New Size(320, 240)
@@ -17,15 +17,9 @@ Public Class AnalogCamLiveJ
     Public AnalogIndex As Integer = 0
     Public SubAnalogIndex As Integer = -1
 
-    Public Event OnError(ByVal sender As Object, ByVal e As CamErrorEventArgs) Implements ICameraIP.OnError
-    Public Event OnLog(ByVal sender As Object, ByVal e As CamLogEventArgs) Implements ICameraIP.OnLog
-    Public Event OnImgCallback(ByVal sender As Object, ByVal e As ImgCallbackEventArgs) Implements ICameraIP.OnImgCallback
-    Public Event OnChangeState(ByVal sender As Object, ByVal e As CamCambiaStatoEventArgs) Implements ICameraIP.OnChangeState
-
     Private WithEvents videoSource As VideoCaptureDevice
     Private WithEvents cBar As CrossBar
-    Private _index As Integer
-    Private _row As DataRow
+    ''' <summary>The latest frame, under objLock: its own, as Dispose leaves it (the base releases _immagine).</summary>
     Private img As Bitmap
     Private ultimoFrame As Date
     Private inStop As Boolean = False
@@ -34,9 +28,8 @@ Public Class AnalogCamLiveJ
     Private conLock As New Object
 
     Public Sub New(ByVal index As Integer, ByVal row As DataRow, ByVal altro As Object)
-        _index = index
-        _row = row
-        Me.Altro = altro
+        MyBase.New(index, row, altro)
+        TextEnable = True
     End Sub
 
 #Region "Main"
@@ -44,7 +37,7 @@ Public Class AnalogCamLiveJ
     ''' Connects, then checks every half second: with no frame for 5 seconds the source is reported
     ''' lost (OnError) and reconnected; its first frames after that are logged (OnLog).
     ''' </summary>
-    Public Sub Avvia() Implements ICameraIP.Avvia
+    Public Overrides Sub Avvia()
         Dim perso As Boolean = False
         Do Until disposedValue
             Try
@@ -53,16 +46,16 @@ Public Class AnalogCamLiveJ
                     ElseIf cBar Is Nothing AndAlso videoSource Is Nothing Then
                         Connetti()
                     ElseIf Now.Subtract(ultimoFrame).TotalSeconds > 5 Then
-                        If Not perso Then RaiseEvent OnError(Me, New CamErrorEventArgs(New TimeoutException("Nessun fotogramma dalla scheda analogica " & AnalogIndex), CameraName, 0))
+                        If Not perso Then SollevaOnError(New CamErrorEventArgs(New TimeoutException("Nessun fotogramma dalla scheda analogica " & AnalogIndex), CameraName, 0))
                         perso = True
                         Disconnetti()
                     ElseIf perso AndAlso _camState.stato = enCamState.play Then
                         perso = False
-                        RaiseEvent OnLog(Me, New CamLogEventArgs(CameraName, "Fotogrammi ripresi", 0, False, EventLogEntryType.Information))
+                        SollevaOnLog(New CamLogEventArgs(CameraName, "Fotogrammi ripresi", 0, False, EventLogEntryType.Information))
                     End If
                 End SyncLock
             Catch ex As Exception
-                If Not perso Then RaiseEvent OnError(Me, New CamErrorEventArgs(ex, CameraName, 0))
+                If Not perso Then SollevaOnError(New CamErrorEventArgs(ex, CameraName, 0))
                 perso = True
             End Try
             Thread.Sleep(500)
@@ -142,7 +135,7 @@ Public Class AnalogCamLiveJ
         End SyncLock
     End Sub
 
-    Public Sub Riavvia() Implements ICameraIP.Riavvia
+    Public Overrides Sub Riavvia()
         SyncLock conLock
             inStop = False
             ' The card's other inputs restart with it, so that a new frame size reaches them all.
@@ -151,127 +144,39 @@ Public Class AnalogCamLiveJ
         End SyncLock
     End Sub
 
-    Public Function LeggiImmagine() As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine() As Bitmap
         SyncLock objLock
             If img Is Nothing Then Return Nothing
             Return New Bitmap(img)
         End SyncLock
     End Function
 
-    Public Function LeggiImmagine(ByVal size As Size) As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine(ByVal size As Size) As Bitmap
         SyncLock objLock
             If img Is Nothing Then Return Nothing
             Return Utility.ResizeImage(img, size.Width, size.Height, If(TextEnable, CameraName, String.Empty))
         End SyncLock
     End Function
 
-    Public Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame Implements ICameraIP.getFrame
+    Public Overrides Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame
         Return Nothing
     End Function
 
-    Public Function DrawFrame(ByVal g As IntPtr, ByVal dimens As Size) As Boolean Implements ICameraIP.DrawFrame
-        Return False
+    Public Overrides Function GetPnlSett() As Control
+        Return New pnlImpostazioni With {.CameraRow = CameraRow}
     End Function
-
-    Public Function GetPnlSett() As Control Implements ICameraIP.GetPnlSett
-        Return New pnlImpostazioni With {.CameraRow = _row}
-    End Function
-
-    Public Function GetPnlPTZ() As Control Implements ICameraIP.GetPnlPTZ
-        Return Nothing
-    End Function
-
-    Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        Return _rec.Avvia()
-    End Function
-
-    Public Function StopRec() Implements ICameraIP.StopRec
-        Return _rec.Ferma()
-    End Function
-
-    Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
-        Return True
-    End Function
-
-    Public Function StopLive() As Boolean Implements ICameraIP.StopLive
-        Return True
-    End Function
-
-    Public Sub ShowPropWindow() Implements ICameraIP.ShowPropWindow
-    End Sub
 #End Region
 
 #Region "Properties"
-    Private _camState As CamStateStruct
-    Private ReadOnly _rec As New Registrazione(Me)
-    Public Property camState As CamStateStruct Implements ICameraIP.camState
-        Get
-            Return _rec.Stato(_camState)
-        End Get
-        Set(ByVal value As CamStateStruct)
-            _camState = value
-        End Set
-    End Property
-    Public Property TextEnable As Boolean = True Implements ICameraIP.TextEnable
-    Public Property Altro As Object Implements ICameraIP.Altro
-    Public Property RECORDING_ID As Guid Implements ICameraIP.RECORDING_ID
-    Public Property ShowOrigSize As Boolean Implements ICameraIP.ShowOrigSize
-    Public Property inCiclico As Boolean Implements ICameraIP.inCiclico
-
-    Public ReadOnly Property CameraName() As String Implements ICameraIP.CameraName
-        Get
-            Return CNullS(_row("CAMERA_NAME"))
-        End Get
-    End Property
-
-    Public ReadOnly Property CameraID() As Integer Implements ICameraIP.CameraID
-        Get
-            Return CNullI(_row("CAMERA_ID"))
-        End Get
-    End Property
-
-    Public Property CameraRow() As DataRow Implements ICameraIP.CameraRow
-        Get
-            Return _row
-        End Get
-        Set(ByVal value As DataRow)
-            _row = value
-        End Set
-    End Property
-
-    Public ReadOnly Property Index() As Integer Implements ICameraIP.Index
-        Get
-            Return _index
-        End Get
-    End Property
-
-    Public ReadOnly Property Width() As Integer Implements ICameraIP.Width
+    Public Overrides ReadOnly Property Width() As Integer
         Get
             Return _vSize.Width
         End Get
     End Property
 
-    Public ReadOnly Property Height() As Integer Implements ICameraIP.Height
+    Public Overrides ReadOnly Property Height() As Integer
         Get
             Return _vSize.Height
-        End Get
-    End Property
-
-    Public ReadOnly Property CodecID() As Integer Implements ICameraIP.CodecID
-        Get
-            Return 0
-        End Get
-    End Property
-
-    Public ReadOnly Property MAC_IP() As String Implements ICameraIP.MAC_IP
-        Get
-            Return CNullS(_row("MAC"))
-        End Get
-    End Property
-
-    Public ReadOnly Property Caratteristiche() As CaratteristicheStruct Implements ICameraIP.Caratteristiche
-        Get
-            Return New CaratteristicheStruct(CNullS(_row("PRODUCT_ID")))
         End Get
     End Property
 #End Region
@@ -281,7 +186,7 @@ Public Class AnalogCamLiveJ
     ''' cameras); a number, the video format sent by the web server, picks the capture frame size
     ''' from the card's VideoCapabilities and restarts the capture.
     ''' </summary>
-    Public Sub Comando(ByVal cmd As Object) Implements ICameraIP.Comando
+    Public Overrides Sub Comando(ByVal cmd As Object)
         Try
             If CStr(cmd) = "StartCamera" Then
                 inStop = False
@@ -299,8 +204,7 @@ Public Class AnalogCamLiveJ
         End Try
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _rec.Ferma()
+    Protected Overrides Sub Arresta()
         SyncLock conLock
             disposedValue = True
             Disconnetti()
