@@ -12,12 +12,7 @@ Imports Dalvidor.SorgenteVideo.Win32
 ''' telecamera è persa e viene ricollegata. I comandi PTZ di pnlPTZ passano da kInvioComando.
 ''' </summary>
 Public Class ZalvaRelIPCamera
-    Implements ICameraIP
-
-    Public Event OnError(ByVal sender As Object, ByVal e As CamErrorEventArgs) Implements ICameraIP.OnError
-    Public Event OnLog(ByVal sender As Object, ByVal e As CamLogEventArgs) Implements ICameraIP.OnLog
-    Public Event OnImgCallback(ByVal sender As Object, ByVal e As ImgCallbackEventArgs) Implements ICameraIP.OnImgCallback
-    Public Event OnChangeState(ByVal sender As Object, ByVal e As CamCambiaStatoEventArgs) Implements ICameraIP.OnChangeState
+    Inherits TelecameraBase
 
     Private Const ATTESA_FRAME As Integer = 10000
 
@@ -29,8 +24,6 @@ Public Class ZalvaRelIPCamera
     Private frameSize As Size
     Private dib As BITMAPINFO
     Private ultimoFrame As DateTime = DateTime.MinValue
-    Private _camState As New CamStateStruct(enCamState.disconnesso, 0, 0, 0)
-    Private ReadOnly _rec As New Registrazione(Me)
     Private riconnetti As Boolean = False
     Private ReadOnly fermo As New ManualResetEvent(False)
     Private emailSospesaFino As DateTime = DateTime.MinValue
@@ -38,9 +31,8 @@ Public Class ZalvaRelIPCamera
     Private disposedValue As Boolean = False
 
     Public Sub New(ByVal index As Integer, ByVal row As DataRow, ByVal altro As Object)
-        Me.Index = index
-        Me.CameraRow = row
-        Me.Altro = altro
+        MyBase.New(index, row, altro)
+        TextEnable = True
         callback = AddressOf Immagine
     End Sub
 
@@ -49,7 +41,7 @@ Public Class ZalvaRelIPCamera
     ''' Runs on the provider's background thread until Dispose: connects, and connects again after
     ''' Riavvia or when frames stop, reporting the loss once and the return in the log.
     ''' </summary>
-    Public Sub Avvia() Implements ICameraIP.Avvia
+    Public Overrides Sub Avvia()
         Dim connessa As Boolean = True
         Do
             SyncLock Me
@@ -65,7 +57,7 @@ Public Class ZalvaRelIPCamera
                     If esito <> SDK10000API.SDK10000_ERROR_NO_ERROR AndAlso connessa Then
                         Persa("Connessione non riuscita, errore KMpeg4 " & esito, esito)
                     ElseIf esito = SDK10000API.SDK10000_ERROR_NO_ERROR AndAlso Not connessa Then
-                        RaiseEvent OnLog(Me, New CamLogEventArgs(CameraName, "Connessione ripristinata", 0, False, EventLogEntryType.Information))
+                        SollevaOnLog(New CamLogEventArgs(CameraName, "Connessione ripristinata", 0, False, EventLogEntryType.Information))
                     End If
                     connessa = (esito = SDK10000API.SDK10000_ERROR_NO_ERROR)
                 End If
@@ -96,7 +88,7 @@ Public Class ZalvaRelIPCamera
             SDK10000API.KSetImageCallback(h, CUInt(Index), callback)
             esito = SDK10000API.KStartStreaming(h)
         End If
-        Stato(If(esito = SDK10000API.SDK10000_ERROR_NO_ERROR, enCamState.play, enCamState.disconnesso))
+        CambiaStato(If(esito = SDK10000API.SDK10000_ERROR_NO_ERROR, enCamState.play, enCamState.disconnesso))
         Return esito
     End Function
 
@@ -116,17 +108,11 @@ Public Class ZalvaRelIPCamera
     End Function
 
     Private Sub Persa(ByVal testo As String, ByVal codice As Integer)
-        Stato(enCamState.disconnesso)
-        RaiseEvent OnError(Me, New CamErrorEventArgs(New ApplicationException(testo), "ZalvaRelIPCamera-" & CameraName, codice))
+        CambiaStato(enCamState.disconnesso)
+        SollevaOnError(New CamErrorEventArgs(New ApplicationException(testo), "ZalvaRelIPCamera-" & CameraName, codice))
         If DateTime.Now > emailSospesaFino Then
             ThreadPool.QueueUserWorkItem(AddressOf Email.SpedisciEmail, New Object() {"Telecamera " & CameraName, testo, Email.EventType.NetworkLost})
         End If
-    End Sub
-
-    Private Sub Stato(ByVal stato As enCamState)
-        If _camState.stato = stato Then Return
-        _camState.stato = stato
-        RaiseEvent OnChangeState(Me, New CamCambiaStatoEventArgs(CameraID, CameraName, stato))
     End Sub
 
     Private Sub Immagine(ByVal UserParam As UInteger, ByVal buf As IntPtr, ByVal len As UInteger, ByVal dwWidth As UInteger, ByVal dwHeight As UInteger)
@@ -141,22 +127,22 @@ Public Class ZalvaRelIPCamera
             _camState.framerate = CInt(1000 / Math.Max(_camState.msFrameEvery, 1))
             _camState.ImmLength = len
             ultimoFrame = adesso
-            RaiseEvent OnImgCallback(Me, New ImgCallbackEventArgs)
+            SollevaOnImgCallback()
         Catch ex As Exception
             ShowInLog("ZalvaRelIPCamera-Immagine", ex, "Sistema", "ZalvaRel")
         End Try
     End Sub
 
-    Public Sub Riavvia() Implements ICameraIP.Riavvia
+    Public Overrides Sub Riavvia()
         riconnetti = True
     End Sub
 
-    Public Function LeggiImmagine() As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine() As Bitmap
         Return LeggiImmagine(frameSize)
     End Function
 
     ''' <summary>A copy of the latest frame at the asked size, with name and time when TextEnable.</summary>
-    Public Function LeggiImmagine(ByVal size As Size) As Bitmap Implements ICameraIP.LeggiImmagine
+    Public Overrides Function LeggiImmagine(ByVal size As Size) As Bitmap
         If size.IsEmpty Then size = If(frameSize.IsEmpty, New Size(320, 240), frameSize)
         SyncLock lockFrame
             If frame Is Nothing Then Return Utility.create_BMP(size, "Nessuna immagine")
@@ -174,22 +160,18 @@ Public Class ZalvaRelIPCamera
         End SyncLock
     End Function
 
-    Public Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame Implements ICameraIP.getFrame
+    Public Overrides Function getFrame(ByRef i As Integer, ByRef serie As Guid) As SVGlobali.VideoFrame
         SyncLock lockFrame
             Return New SVGlobali.VideoFrame(CType(frame?.Clone, Byte()), frameSize.Width, frameSize.Height, ultimoFrame.ToFileTime, serie)
         End SyncLock
     End Function
 
-    Public Function DrawFrame(ByVal g As IntPtr, ByVal dimens As Size) As Boolean Implements ICameraIP.DrawFrame
-        Return False
-    End Function
-
-    Public Function GetPnlSett() As Control Implements ICameraIP.GetPnlSett
+    Public Overrides Function GetPnlSett() As Control
         Return New pnlImpostazioni With {.CameraRow = CameraRow}
     End Function
 
     ''' <summary>One panel per camera, so that its preset list and scan state last between calls.</summary>
-    Public Function GetPnlPTZ() As Control Implements ICameraIP.GetPnlPTZ
+    Public Overrides Function GetPnlPTZ() As Control
         SyncLock lockFrame
             If _pnlPTZ Is Nothing Then
                 _pnlPTZ = New pnlPTZ
@@ -219,94 +201,24 @@ Public Class ZalvaRelIPCamera
     Public Sub SospendiEmail()
         emailSospesaFino = DateTime.Now.AddMinutes(3)
     End Sub
-
-    Public Function AvviaRec() As Boolean Implements ICameraIP.AvviaRec
-        Return _rec.Avvia()
-    End Function
-
-    Public Function StopRec() As Object Implements ICameraIP.StopRec
-        Return _rec.Ferma()
-    End Function
-
-    Public Function AvviaLive() As Boolean Implements ICameraIP.AvviaLive
-        Return True
-    End Function
-
-    Public Function StopLive() As Boolean Implements ICameraIP.StopLive
-        Return True
-    End Function
-
-    Public Sub ShowPropWindow() Implements ICameraIP.ShowPropWindow
-    End Sub
-
-    Public Sub Comando(ByVal cmd As Object) Implements ICameraIP.Comando
-    End Sub
 #End Region
 
 #Region "Properties"
-    Public Property camState() As CamStateStruct Implements ICameraIP.camState
-        Get
-            Return _rec.Stato(_camState)
-        End Get
-        Set(ByVal value As CamStateStruct)
-            _camState = value
-        End Set
-    End Property
-
-    Public ReadOnly Property CameraName() As String Implements ICameraIP.CameraName
-        Get
-            Return TypeCheck.CNullS(CameraRow("CAMERA_NAME"))
-        End Get
-    End Property
-
-    Public ReadOnly Property CameraID() As Integer Implements ICameraIP.CameraID
-        Get
-            Return TypeCheck.CNullI(CameraRow("CAMERA_ID"))
-        End Get
-    End Property
-
-    Public Property CameraRow() As DataRow Implements ICameraIP.CameraRow
-    Public Property TextEnable() As Boolean = True Implements ICameraIP.TextEnable
-    Public Property Altro() As Object Implements ICameraIP.Altro
-    Public ReadOnly Property Index() As Integer Implements ICameraIP.Index
-    Public Property RECORDING_ID() As Guid Implements ICameraIP.RECORDING_ID
-    Public Property ShowOrigSize() As Boolean Implements ICameraIP.ShowOrigSize
-    Public Property inCiclico() As Boolean Implements ICameraIP.inCiclico
-
-    Public ReadOnly Property Width() As Integer Implements ICameraIP.Width
+    Public Overrides ReadOnly Property Width() As Integer
         Get
             Return frameSize.Width
         End Get
     End Property
 
-    Public ReadOnly Property Height() As Integer Implements ICameraIP.Height
+    Public Overrides ReadOnly Property Height() As Integer
         Get
             Return frameSize.Height
-        End Get
-    End Property
-
-    Public ReadOnly Property CodecID() As Integer Implements ICameraIP.CodecID
-        Get
-            Return 0
-        End Get
-    End Property
-
-    Public ReadOnly Property MAC_IP() As String Implements ICameraIP.MAC_IP
-        Get
-            Return TypeCheck.CNullS(CameraRow("MAC"))
-        End Get
-    End Property
-
-    Public ReadOnly Property Caratteristiche() As CaratteristicheStruct Implements ICameraIP.Caratteristiche
-        Get
-            Return New CaratteristicheStruct(TypeCheck.CNullS(CameraRow("PRODUCT_ID")))
         End Get
     End Property
 #End Region
 
     ''' <summary>Stops the connection thread and closes the SDK interface.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _rec.Ferma()
+    Protected Overrides Sub Arresta()
         fermo.Set()
         SyncLock Me
             If disposedValue Then Return
