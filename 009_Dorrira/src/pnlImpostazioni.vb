@@ -7,6 +7,6 @@ Public Class pnlImpostazioni
     Inherits Dalvidor.SorgenteVideo.pnlImpostazioniBase
 
     Public Sub New()
-        MyBase.New({"SERVER_IP", "HTTP_PORT", "STREAMING_PORT", "CHANNEL_NO", "USERNAME", "PASSWORD"}, {"IP", "HPort", "VPort", "Channel", "", ""}, True)
+        MyBase.New({"SERVER_IP", "HTTP_PORT", "STREAMING_PORT", "CHANNEL_NO", "USERNAME", "PASSWORD"}, {"IP", "HPort", "VPort", "Channel", "", ""})
     End Sub
 End Class

@@ -8,6 +8,6 @@ Public Class pnlImpostazioni
     Inherits Dalvidor.SorgenteVideo.pnlImpostazioniBase
 
     Public Sub New()
-        MyBase.New({"SERVER_IP", "HTTP_PORT", "USERNAME", "PASSWORD", "PRODUCT_ID"}, {"IP", "HPort", "", "", "ProductID"}, False)
+        MyBase.New({"SERVER_IP", "HTTP_PORT", "USERNAME", "PASSWORD", "PRODUCT_ID"}, {"IP", "HPort", "", "", "ProductID"})
     End Sub
 End Class

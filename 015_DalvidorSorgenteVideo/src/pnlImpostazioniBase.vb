@@ -7,17 +7,14 @@ Public MustInherit Class pnlImpostazioniBase
     Inherits UserControl
 
     Private ReadOnly _campi(), _chiavi() As String
-    Private ReadOnly _scriviDati As Boolean
     Private _row As DataRow
     Private _dati As Hashtable
 
     ''' <param name="campi">The columns of the row, one text box each.</param>
     ''' <param name="chiavi">The key of a found camera for each column.</param>
-    ''' <param name="scriviDati">A value of DatiIniziali goes into the row also when its box shows it already.</param>
-    Protected Sub New(ByVal campi() As String, ByVal chiavi() As String, ByVal scriviDati As Boolean)
+    Protected Sub New(ByVal campi() As String, ByVal chiavi() As String)
         _campi = campi
         _chiavi = chiavi
-        _scriviDati = scriviDati
         For i As Integer = campi.Length - 1 To 0 Step -1
             Dim riga As New Panel With {.Dock = DockStyle.Top, .Height = 26}
             Dim txt As New TextBox With {.Name = campi(i), .Dock = DockStyle.Fill, .UseSystemPasswordChar = campi(i) = "PASSWORD"}
@@ -54,7 +51,7 @@ Public MustInherit Class pnlImpostazioniBase
             Dim txt As TextBox = CType(Controls.Find(_campi(i), True)(0), TextBox)
             If _dati IsNot Nothing AndAlso _dati(_chiavi(i)) IsNot Nothing Then
                 txt.Text = CStr(_dati(_chiavi(i)))
-                If _scriviDati Then Scrivi(txt)
+                Scrivi(txt)
             ElseIf _row IsNot Nothing AndAlso _row.Table.Columns.Contains(_campi(i)) Then
                 txt.Text = Dalvidor.DB.TypeCheck.CNullS(_row(_campi(i)))
             End If
