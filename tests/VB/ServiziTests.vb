@@ -163,4 +163,25 @@ Public Class ServiziTests
         Assert.DoesNotContain(42, allarmi)
         Assert.Empty(LogCentraleManager.GetEventiLim(Today.AddDays(1)).Tables(0).Rows)
     End Sub
+    <Fact>
+    Public Sub RiduzioneOrariaTieneLeRighePiuRecenti()
+        ' 15,010 log rows a minute apart, written straight into the stand-in's file in its date format
+        Dim inizio As New Date(2020, 1, 1)
+        Using c As New SQLite.SQLiteConnection("Data Source=DatiProva.db")
+            c.Open()
+            Using t = c.BeginTransaction(), cmd As New SQLite.SQLiteCommand("INSERT INTO Log_Eventi (DataOra, Descrizione) VALUES (@d, 'riduzione')", c, t)
+                Dim d = cmd.Parameters.Add("@d", DbType.String)
+                For i = 0 To 15009
+                    d.Value = inizio.AddMinutes(i).ToString("yyyy-MM-dd HH:mm:ss.fff")
+                    cmd.ExecuteNonQuery()
+                Next
+                t.Commit()
+            End Using
+        End Using
+        ' The hourly timer's own handler runs the batch
+        GetType(VerDimSQLTable).GetMethod("tCheck_Elapsed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New VerDimSQLTable, {Nothing, Nothing})
+        Dim ad As New AccessoDati
+        Assert.Equal(15000, CInt(ad.ExecuteScalar("SELECT COUNT(*) FROM Log_Eventi WHERE Descrizione='riduzione'")))
+        Assert.Equal(inizio.AddMinutes(10), CDate(ad.ExecuteScalar("SELECT MIN(DataOra) FROM Log_Eventi WHERE Descrizione='riduzione'")))
+    End Sub
 End Class
