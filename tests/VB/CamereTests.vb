@@ -129,7 +129,6 @@ Public Class CamereTests
     Public Sub LeggiImmagineMostraUnFotogramma()
         Dim f As New Form1
         f.Show()
-        CType(f.Controls("NumericUpDown1"), NumericUpDown).Maximum = Demo
         CType(f.Controls("NumericUpDown1"), NumericUpDown).Value = Demo
         CType(f.Controls("btnLeggiImmagine"), Button).PerformClick()
         Assert.Equal(New Size(640, 480), CType(f.Controls("PictureBox1"), PictureBox).Image.Size)

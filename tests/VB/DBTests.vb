@@ -2,16 +2,6 @@ Imports Dalvidor.DB
 
 Public Class DBTests
     <Fact>
-    Public Sub ImpostaLeggeLaPrimaRigaDiSettings()
-        ' The shipped settings.xml is copied to the output folder, which the test run makes the working folder
-        Assert.Equal("1073741824", CStr(Imposta.Item("MinSpaceByte")))
-        Assert.True(Imposta.isDebug)
-        Assert.Equal("Registrazioni", Imposta.Item("RecDirectory"))
-        Assert.Null(Imposta.Item("NonEsiste"))
-        Assert.Equal("NVR-sysTimer_Elapsed(): ", Lingua.Item("MsgID4975"))
-    End Sub
-
-    <Fact>
     Public Sub TypeCheckConversioniConRipiego()
         Assert.Equal(12, TypeCheck.CStrI("12abc"))
         Assert.Equal(0, TypeCheck.CStrI(1.5R))

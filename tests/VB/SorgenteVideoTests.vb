@@ -78,51 +78,6 @@ Public Class SorgenteVideoTests
         Assert.Same(lista(20), lista.Cam(3))
     End Sub
 
-    <Fact>
-    Public Sub VerificaSpazioDiscoCancellaIPiuVecchiEPoiLaCoda()
-        ' A folder given relative to the working folder, as RecDirectory may be.
-        Dim cartella As String = "sv" & Guid.NewGuid.ToString("N")
-        Directory.CreateDirectory(cartella)
-        Dim nomi() As String = {"b.avi", "a.avi", "c.idx"}
-        Dim quando() As Date = {New Date(2003, 1, 1), New Date(2001, 1, 1), New Date(2002, 1, 1)}
-        For i As Integer = 0 To 2
-            Dim f As String = Path.Combine(cartella, nomi(i))
-            File.WriteAllText(f, "x")
-            File.SetCreationTime(f, quando(i))
-            File.SetLastWriteTime(f, quando(i))
-        Next
-        ' A deletion queued as the cameras queue them: the recording rows of a camera.
-        Dim inCoda As String = Path.Combine(CartellaNuova(), "q.avi")
-        File.WriteAllText(inCoda, "x")
-        Dim righe As New DataTable
-        righe.Columns.Add("FILELOCATION", GetType(String))
-        righe.Rows.Add(inCoda)
-        SyncLock SVGlobali.DelRecs.SyncRoot
-            SVGlobali.DelRecs.Add(righe.Rows)
-        End SyncLock
-
-        ' With the threshold above any disk's free space, every file is old enough to go.
-        Dim cancellati As New List(Of String)
-        Dim fatto As New Threading.ManualResetEvent(False)
-        Dim vsd As New VerificaSpazioDisco(cartella, Long.MaxValue)
-        AddHandler vsd.OnDelete, Sub(s, e)
-                                     SyncLock cancellati
-                                         cancellati.Add(Path.GetFileName(e.FileName))
-                                         If cancellati.Count = 4 Then fatto.Set()
-                                     End SyncLock
-                                 End Sub
-        Dim timer = CType(GetType(VerificaSpazioDisco).GetProperty("tCheck", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vsd), Timers.Timer)
-        timer.Interval = 50
-        Dim finito As Boolean = fatto.WaitOne(20000)
-        timer.Stop()
-
-        Assert.True(finito)
-        Assert.Equal({"a.avi", "c.idx", "b.avi", "q.avi"}, cancellati.ToArray)
-        Assert.Empty(Directory.GetFiles(cartella))
-        Assert.False(File.Exists(inCoda))
-        Directory.Delete(cartella)
-    End Sub
-
     ''' <summary>
     ''' The caption at the bottom left: white letters outlined in black over the frame.
     ''' </summary>

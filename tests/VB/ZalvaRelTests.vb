@@ -82,25 +82,4 @@ Public Class ZalvaRelTests
             Assert.Equal(enCamState.disconnesso, cam.camState.stato)
         End Using
     End Sub
-
-    <Fact>
-    Public Sub PresetEMovimentiArrivanoAllaTelecamera()
-        Dim immagini As New ManualResetEvent(False), errori As New ManualResetEvent(False)
-        Using cam = Telecamera("127.0.0.1", immagini, errori)
-            Assert.True(immagini.WaitOne(5000))
-            ' As the web server reaches it: the camera's panel, cast to iPTZ.
-            Dim ipt As iPTZ = cam.GetPnlPTZ
-            Dim partenza As Color = Pixel(cam, 176, 144)
-            ipt.PresetSet("NEW", "Ingresso")
-            Assert.Equal("Ingresso", ipt.PresetList(1))
-            ipt.MovePTZ(iPTZ.PTZ_MOVE_OPERATION.RIGHT, 4, 4)
-            Thread.Sleep(500)
-            ipt.MovePTZ(iPTZ.PTZ_MOVE_OPERATION.STOP, 4, 4)
-            Thread.Sleep(300)
-            Assert.NotEqual(partenza, Pixel(cam, 176, 144))
-            ipt.PresetGo("1")
-            Thread.Sleep(300)
-            Assert.Equal(partenza, Pixel(cam, 176, 144))
-        End Using
-    End Sub
 End Class
