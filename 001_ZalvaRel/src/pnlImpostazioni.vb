@@ -51,7 +51,7 @@ Public Class pnlImpostazioni
             If _datiIniziali IsNot Nothing AndAlso campi(i, 1) IsNot Nothing AndAlso _datiIniziali(campi(i, 1)) IsNot Nothing Then
                 caselle(campi(i, 0)).Text = CStr(_datiIniziali(campi(i, 1)))
             ElseIf _cameraRow IsNot Nothing Then
-                caselle(campi(i, 0)).Text = TypeCheck.CNullS(_cameraRow(campi(i, 0)))
+                caselle(campi(i, 0)).Text = Convert.ToString(_cameraRow(campi(i, 0)))
             End If
         Next
     End Sub

@@ -53,10 +53,12 @@ Public Class DemoPlayJ
             Dim x As Integer = Math.Abs((_nFrame * 12) Mod (2 * (Larghezza - 80)) - (Larghezza - 80))
             Dim y As Integer = Math.Abs((_nFrame * 7) Mod (2 * (Altezza - 80)) - (Altezza - 80))
             g.FillEllipse(Brushes.Orange, x, y, 80, 80)
-            Using fnt As New Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Pixel)
-                g.DrawString(CameraName, fnt, Brushes.White, 10, 10)
-                g.DrawString(Now.ToString("dd/MM/yyyy HH:mm:ss"), fnt, Brushes.Yellow, 10, Altezza - 34)
-            End Using
+            SyncLock Win32.GDI.Testo
+                Using fnt As New Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Pixel)
+                    g.DrawString(CameraName, fnt, Brushes.White, 10, 10)
+                    g.DrawString(Now.ToString("dd/MM/yyyy HH:mm:ss"), fnt, Brushes.Yellow, 10, Altezza - 34)
+                End Using
+            End SyncLock
         End Using
         Dim vecchio As Bitmap
         SyncLock _blocco

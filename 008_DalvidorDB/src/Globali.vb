@@ -489,8 +489,8 @@ Public Class Globali
                                         Continue Do
                                     End If
                                     Utente.ShortName = TypeCheck.CNullS(.Item("ShortName"))
-                                    ' Stores the normalised typed code, while the two name-based
-                                    ' methods above store ShortName instead.
+                                    ' Stores the normalised typed code, as AutenticaUtenteP does,
+                                    ' while AutenticaUtente above stores ShortName instead.
                                     Utente.Codice = codice
                                     Utente.LongName = TypeCheck.CNullS(.Item("LongName"))
                                     Utente.ruolo = TypeCheck.CNullI(.Item("n"))

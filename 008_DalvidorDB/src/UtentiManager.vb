@@ -54,7 +54,7 @@ Public Class UtentiManager
             ' New parameter instances for the second read, since a SqlParameter cannot belong to
             ' two parameter collections.
             param = {New SqlParameter("@abilitato", True)}
-            dsSchema = AD.LeggiDati(sql, param, False, "Codici")
+            dsSchema = AD.LeggiDati(sql, param, True, "Codici")
         End If
 
         ' Encryption is read from the schema: a Codice column wider than 100 characters means

@@ -107,9 +107,9 @@ Public Class PlaybackCTL
                                 Dim i As Integer = 0
                                 Do
                                     ' bRaise is True only on the pass that starts at position
-                                    ' value - 2. Other passes call VideoFrameUpdate with its
+                                    ' value - 1. Other passes call VideoFrameUpdate with its
                                     ' flag set and do not redraw.
-                                    Me.VideoUpdater(Me.CurrentPosition = value - 2)
+                                    Me.VideoUpdater(Me.CurrentPosition = value - 1)
                                     i += 1
                                 Loop Until Me.CurrentPosition = value Or i = 1000
                             End If

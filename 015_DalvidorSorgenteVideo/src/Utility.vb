@@ -40,9 +40,14 @@ Public Class Utility
     Public Shared Function GetBmpBlack(ByVal size As Size) As Bitmap
         ' The cache is keyed by width only, so a later request with the same width gets the
         ' bitmap, and the height, from the first request.
-        If bmpBlack(size.Width) Is Nothing OrElse CType(bmpBlack(size.Width), System.Drawing.Bitmap).PixelFormat = System.Drawing.Imaging.PixelFormat.Undefined Then
+        Try
+            If bmpBlack(size.Width) Is Nothing OrElse CType(bmpBlack(size.Width), System.Drawing.Bitmap).PixelFormat = System.Drawing.Imaging.PixelFormat.Undefined Then
+                bmpBlack(size.Width) = New Drawing.Bitmap(size.Width, size.Height)
+            End If
+        Catch ex As ArgumentException
+            ' Mono's answer for a disposed bitmap, where .NET Framework reads Undefined
             bmpBlack(size.Width) = New Drawing.Bitmap(size.Width, size.Height)
-        End If
+        End Try
         Return CType(bmpBlack(size.Width), Drawing.Bitmap)
     End Function
 

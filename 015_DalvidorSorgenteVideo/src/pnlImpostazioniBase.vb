@@ -53,7 +53,7 @@ Public MustInherit Class pnlImpostazioniBase
                 txt.Text = CStr(_dati(_chiavi(i)))
                 Scrivi(txt)
             ElseIf _row IsNot Nothing AndAlso _row.Table.Columns.Contains(_campi(i)) Then
-                txt.Text = Dalvidor.DB.TypeCheck.CNullS(_row(_campi(i)))
+                txt.Text = Convert.ToString(_row(_campi(i)))
             End If
         Next
     End Sub

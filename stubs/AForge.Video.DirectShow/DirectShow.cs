@@ -2,8 +2,7 @@
 // DirectShow, which is not here: only the members that 004_AnalogCam uses. The video capture devices
 // are the ones the environment variable AFORGE_VIDEO_DEVICES lists, by name, separated by ';'
 // (none when it is not set). A started device generates its frames itself: each frame is filled
-// with the colour of the crossbar input it comes from (Palette, input 0 when none is set) and
-// shows the device's name, the input and a frame number in its top-left corner.
+// with the colour of the crossbar input it comes from (Palette, input 0 when none is set).
 using System;
 using System.Collections;
 using System.Drawing;
@@ -115,24 +114,19 @@ namespace AForge.Video.DirectShow
         {
             Size size = DesiredFrameSize.IsEmpty ? new Size(320, 240) : DesiredFrameSize;
             int interval = 1000 / Math.Max(DesiredFrameRate, 1);
-            using (Font font = new Font(FontFamily.GenericSansSerif, 10))
+            while (!stopEvent.WaitOne(0))
             {
-                for (long n = 0; !stopEvent.WaitOne(0); n++)
+                int input = SetCrossBarChannel;
+                using (Bitmap frame = new Bitmap(size.Width, size.Height))
                 {
-                    int input = SetCrossBarChannel;
-                    using (Bitmap frame = new Bitmap(size.Width, size.Height))
+                    using (Graphics g = Graphics.FromImage(frame))
                     {
-                        using (Graphics g = Graphics.FromImage(frame))
-                        {
-                            g.Clear(Palette[((input % Palette.Length) + Palette.Length) % Palette.Length]);
-                            g.FillRectangle(Brushes.Black, 0, 0, Math.Min(size.Width, 200), Math.Min(size.Height, 20));
-                            g.DrawString(name + " - ingresso " + input + " - " + n, font, Brushes.White, 2, 2);
-                        }
-                        NewFrameEventHandler handler = NewFrame;
-                        if (handler != null) handler(this, new NewFrameEventArgs(frame));
+                        g.Clear(Palette[((input % Palette.Length) + Palette.Length) % Palette.Length]);
                     }
-                    stopEvent.WaitOne(interval);
+                    NewFrameEventHandler handler = NewFrame;
+                    if (handler != null) handler(this, new NewFrameEventArgs(frame));
                 }
+                stopEvent.WaitOne(interval);
             }
         }
     }

@@ -8,6 +8,8 @@ Imports System.Data.SqlClient
 Friend Module ServerDiProva
     Private ReadOnly blocco As New Object
     Private server As Object
+    ''' <summary>The first read of the users, on the new data file: it seeds the default ones.</summary>
+    Public UtentiIniziali As DataSet
 
     Sub Avvia(Optional ByVal dati As String = "DatiProva.db")
         SyncLock blocco
@@ -20,6 +22,7 @@ Friend Module ServerDiProva
                 AccessoDati.cs = cs.ConnectionString
                 If File.Exists(dati) Then File.Delete(dati)
                 server = SqlServer.TdsServer.Start(porta, dati)
+                UtentiIniziali = UtentiManager.GetUtentiList()
             End If
         End SyncLock
     End Sub
@@ -63,7 +66,8 @@ Public Class DatiTests
 
     <Fact>
     Public Sub UtentiPredefinitiCreatiETrovatiDalCodice()
-        UtentiManager.GetUtentiList()
+        ' The read that seeded them shows their codes plain too
+        Assert.Contains("123456", ServerDiProva.UtentiIniziali.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Codice"))))
         Dim master = UtentiManager.GetUtente("123456").Tables(0).Rows(0)
         Assert.Equal("Master", master("ShortName"))
         Assert.Equal(2, master("n"))

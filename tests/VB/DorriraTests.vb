@@ -50,6 +50,10 @@ Public Class DorriraTests
                 Assert.Equal("127.0.0.1", riga("SERVER_IP"))
                 Assert.Equal(1, riga("CHANNEL_NO"))
             End Using
+            ' Without a found camera it shows the row's numbers too
+            Using pnl = provider.GetPnlSett(Nothing, RigaCamera(2, 1))
+                Assert.Equal("5000", pnl.Controls.Find("STREAMING_PORT", True)(0).Text)
+            End Using
         Finally
             Environment.SetEnvironmentVariable("HHNET_DEVICE_CHANNELS", Nothing)
         End Try

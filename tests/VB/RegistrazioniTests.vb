@@ -73,6 +73,10 @@ Public Class RegistrazioniTests
         Dim riga = Registra(4000)
         Dim play = "jpeg?sID=pb&ris=320x240&play=" & riga("RECORDING_ID").ToString
         Testo(play & "&cmd=8")
+        ' a recording that is not there gives the black picture, each time
+        For i = 1 To 2
+            Assert.Equal(Color.Black.ToArgb, Immagine("jpeg?sID=nero&ris=320x240&play=" & Guid.NewGuid.ToString & "&cmd=8").GetPixel(160, 120).ToArgb)
+        Next
         Dim primo, secondo As Bitmap
         Dim limite = Now.AddSeconds(10)
         Do
@@ -97,11 +101,17 @@ Public Class RegistrazioniTests
         Assert.Equal(fermo, Ms())
         Dim k = Array.IndexOf(t, fermo)
         Assert.True(k > 0)
-        ' step forward and back: one line of the .idx each
+        ' step forward and back: one line of the .idx each, back on the frame shown there
         Testo(play & "&cmd=5")
         Assert.Equal(t(k + 1), Ms())
+        ' (a width's picture is kept for one frame's time)
+        Threading.Thread.Sleep(300)
+        Dim avanti = New Utility().BmpToByte(Immagine(play))
+        Testo(play & "&cmd=5")
         Testo(play & "&cmd=4")
-        Assert.Equal(t(k), Ms())
+        Assert.Equal(t(k + 1), Ms())
+        Threading.Thread.Sleep(300)
+        Assert.Equal(avanti, New Utility().BmpToByte(Immagine(play)))
         ' cmd=-3: BeginTime + 2 s, the frame at or before it
         Testo(play & "&cmd=-3")
         Assert.Equal(t.Last(Function(x) x <= 2000), Ms())

@@ -60,6 +60,8 @@ Public Class GDI
     Private Shared memDC As New Dictionary(Of IntPtr, IntPtr)
     Private Shared bitmaps As New HashSet(Of IntPtr)
     Private Shared fonts As New Dictionary(Of IntPtr, Font)
+    ''' <summary>Held while text or a font is made: libgdiplus's text does not bear several threads at once.</summary>
+    Public Shared ReadOnly Testo As New Object
 
     <DllImport("gdiplus")> Private Shared Function GdipDisposeImage(ByVal image As IntPtr) As Integer
     End Function
@@ -204,7 +206,7 @@ Public Class GDI
                 Return SelectObject
             End If
         End SyncLock
-        SyncLock fonts
+        SyncLock Testo
             If Not fonts.ContainsKey(h) Then
                 Dim famiglia As IntPtr, dimensione As Single, stile, unita As Integer
                 Dim nome As New Text.StringBuilder(32)
@@ -227,7 +229,7 @@ Public Class GDI
     ''' made by SelectObject (the Font itself is freed by its owner).
     ''' </summary>
     Public Shared Function DeleteObject(ByVal h As IntPtr) As Boolean
-        SyncLock fonts
+        SyncLock Testo
             If fonts.ContainsKey(h) Then
                 fonts(h).Dispose()
                 Return fonts.Remove(h)
@@ -245,12 +247,12 @@ Public Class GDI
     Public Shared Function TextOut(ByVal hdc As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal s As String, ByVal n As Integer) As Boolean
         Dim f As Font = Nothing
         Usa(hdc)
-        SyncLock fonts
+        SyncLock Testo
             fonts.TryGetValue(fontCorrente, f)
+            Using g As Graphics = Graphics.FromHdc(hdc), pennello As New SolidBrush(ColorTranslator.FromWin32(coloreTesto))
+                g.DrawString(s.Substring(0, n), f, pennello, x, y, StringFormat.GenericTypographic)
+            End Using
         End SyncLock
-        Using g As Graphics = Graphics.FromHdc(hdc), pennello As New SolidBrush(ColorTranslator.FromWin32(coloreTesto))
-            g.DrawString(s.Substring(0, n), f, pennello, x, y, StringFormat.GenericTypographic)
-        End Using
         Return True
     End Function
 
