@@ -479,7 +479,7 @@ namespace EvnoVia
 			{
 				timer.Change(-1,6000);
 				timerStatus.Change(10000,-1);
-				OnTimeout(iStato);
+				if (OnTimeout!=null) OnTimeout(iStato);
 				iStato = StatoConnessione.StandBy;
 			}
 			catch(Exception ex)

@@ -28,16 +28,58 @@ namespace DalvidorTests
             return riga;
         }
 
-        [Fact]
-        public void ScaricaConfigurazioneEStatoInviaEtichetteRiceveComandi()
+        static Process AvviaCentrale(BlockingCollection<string> uscitaCentrale)
         {
-            string indirizzo = Esegui("netns.sh up");
-            var uscitaCentrale = new BlockingCollection<string>();
             var centrale = new Process { StartInfo = new ProcessStartInfo("ip", "netns exec evnovia-centrale mono CentraleEvnoVia.exe Ingresso \"Zona Nord\"")
                 { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true } };
             centrale.OutputDataReceived += (s, e) => { if (e.Data != null) uscitaCentrale.Add(e.Data); };
             centrale.Start();
             centrale.BeginOutputReadLine();
+            return centrale;
+        }
+
+        // With no OnTimeout handler a request that times out still returns the client to stand-by,
+        // so the next request goes out.
+        [Fact]
+        public void DopoUnaRichiestaScadutaSenzaGestoreLaSuccessivaParte()
+        {
+            string indirizzo = Esegui("netns.sh up");
+            var client = new ClsEvnoVia();
+            Process centrale = null;
+            try
+            {
+                var statiImpianto = new BlockingCollection<byte>();
+                var errori = new ConcurrentQueue<string>();
+                client.StatusReceived += () => statiImpianto.Add(client.DATI_IMPIANTO.cDati_Impianto.StatoImpianto);
+                client.OnError += (ex, dove) => errori.Enqueue(dove + ": " + ex.Message);
+                client.Connect(IPAddress.Parse(indirizzo), false); // no panel yet: times out after 6 s
+                Thread.Sleep(7000);
+                var uscitaCentrale = new BlockingCollection<string>();
+                centrale = AvviaCentrale(uscitaCentrale);
+                Assert.Equal("centrale in ascolto su UDP 78", Riga(uscitaCentrale));
+                client.ReqStatusRecordia();
+                byte statoImpianto;
+                Assert.True(statiImpianto.TryTake(out statoImpianto, 5000));
+                Assert.Empty(errori);
+            }
+            finally
+            {
+                client.Dispose();
+                if (centrale != null)
+                {
+                    centrale.StandardInput.Close();
+                    if (!centrale.WaitForExit(5000)) centrale.Kill();
+                }
+                Esegui("netns.sh down");
+            }
+        }
+
+        [Fact]
+        public void ScaricaConfigurazioneEStatoInviaEtichetteRiceveComandi()
+        {
+            string indirizzo = Esegui("netns.sh up");
+            var uscitaCentrale = new BlockingCollection<string>();
+            var centrale = AvviaCentrale(uscitaCentrale);
             var client = new ClsEvnoVia();
             try
             {
