@@ -83,7 +83,7 @@ namespace Sony.CALLALIO.CGIWrapper {
       // The native call fills ptrOpts with the start of a packed array of doubles. Each element
       // sits at start + i * element size, so with 8-byte doubles, entry 3 is read 24 bytes past
       // the start.
-      IntPtr pNode = (IntPtr)((Int32)ptrOpts + i * Marshal.SizeOf(typeof(double)));
+      IntPtr pNode = (IntPtr)((Int64)ptrOpts + i * Marshal.SizeOf(typeof(double)));
       // Each element is copied out of native memory into a managed double, so the list keeps no
       // reference to the native buffer.
       rangeOpts.Add((double)Marshal.PtrToStructure(pNode, typeof(double)));
@@ -314,7 +314,7 @@ namespace Sony.CALLALIO.CGIWrapper {
     {
       // The stride is the 4-byte size of UInt32, so with size 5 the elements start at offsets 0,
       // 4, 8, 12 and 16 from ptrOpts.
-      IntPtr pNode = (IntPtr)((Int32)ptrOpts + i * Marshal.SizeOf(typeof(UInt32)));
+      IntPtr pNode = (IntPtr)((Int64)ptrOpts + i * Marshal.SizeOf(typeof(UInt32)));
       rangeOpts.Add((uint)Marshal.PtrToStructure(pNode, typeof(UInt32)));
     }
     opts=rangeOpts;
@@ -385,7 +385,7 @@ namespace Sony.CALLALIO.CGIWrapper {
     {
       // The stride is the marshalled size of ImageSizeType, which depends on its layout. Changing
       // that struct's fields changes both the offset of each element and how it is read here.
-      IntPtr pNode = (IntPtr)((Int32)ptrOpts + i * Marshal.SizeOf(typeof(ImageSizeType)));
+      IntPtr pNode = (IntPtr)((Int64)ptrOpts + i * Marshal.SizeOf(typeof(ImageSizeType)));
       // Each struct is copied into a managed value, so later changes to native memory do not
       // affect the list.
       rangeOpts.Add((ImageSizeType)Marshal.PtrToStructure(pNode, typeof(ImageSizeType)));
