@@ -317,7 +317,7 @@ using System.Runtime.InteropServices;
 				// past ptr_pr. With num = 3 the reads are at offsets 0, 4 and 8.
 				for(int i = 0; i < num; i++)
 				{
-					IntPtr pos = (IntPtr)((int)ptr_pr + (i * Marshal.SizeOf(typeof(uint))));
+					IntPtr pos = new IntPtr(ptr_pr.ToInt64() + (i * Marshal.SizeOf(typeof(uint))));
 					// ReadInt32 returns a signed int. The cast to uint keeps the same 32 bits, so
 					// a stored value above int.MaxValue comes back as that large unsigned number,
 					// not as a negative one.
@@ -533,7 +533,7 @@ using System.Runtime.InteropServices;
 					// The stride is the marshaled size of PresetPositionName, the layout the
 					// native array uses. It is not the size of the managed object. Element i
 					// starts i * stride bytes past ptr_pr.
-					IntPtr pos = (IntPtr)((int)ptr_pr + (i * Marshal.SizeOf(typeof(PresetPositionName))));
+					IntPtr pos = new IntPtr(ptr_pr.ToInt64() + (i * Marshal.SizeOf(typeof(PresetPositionName))));
 					// PtrToStructure builds a managed copy of each entry, so the list stays usable
 					// after the native buffer is released below.
 					names.Add((PresetPositionName)Marshal.PtrToStructure(pos, typeof(PresetPositionName)));
@@ -963,7 +963,7 @@ using System.Runtime.InteropServices;
 				{
 					// Elements are 4 bytes apart, so element i is read at ptr_pr + i * 4. For
 					// example, i = 5 reads at offset 20.
-					IntPtr pos = (IntPtr)((int)ptr_pr + (i * Marshal.SizeOf(typeof(uint))));
+					IntPtr pos = new IntPtr(ptr_pr.ToInt64() + (i * Marshal.SizeOf(typeof(uint))));
 					seq.Add((uint)Marshal.ReadInt32(pos));
 				}
 
