@@ -172,8 +172,8 @@ namespace Sony.CALLALIO.CGIWrapper
                 // Each element sits one uint past the previous one, so element i is read at the
                 // start address plus i times four bytes; for example, element 3 is read 12 bytes
                 // past the start.
-                IntPtr t = (IntPtr)((int)(uint)dst + i * Marshal.SizeOf(typeof(uint)));
-                list.Add((uint)Marshal.ReadInt32(t));
+                IntPtr t = IntPtr.Size == 8 ? new IntPtr((long)(ulong)dst) : new IntPtr((int)(uint)dst);
+                list.Add((uint)Marshal.ReadInt32(t, i * Marshal.SizeOf(typeof(uint))));
             }
             // The list memory was handed out by the native side, so it goes back through its
             // matching release call only after every element has been copied into the managed
