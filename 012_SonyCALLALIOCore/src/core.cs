@@ -242,11 +242,10 @@ namespace Sony.CALLALIO.Core
 			// two calls the library may report a new error here, which is passed back unchanged.
 			status = helper.MapErrCode(Proxy.snccGetLastRedirect(Handle, ref code, buf1, bufLen1, ref outLen1, buf2, bufLen2, ref outLen2));
 			if (status != CALLALIO_ERROR.SNCERR_NOERROR) return status;
-			// The whole array becomes the string, so any terminating zero or unused tail
-			// characters the library counted in bufLen1 stay in orig_uri; outLen1 is not used to
-			// trim it.
-			orig_uri = new string(buf1);
-			new_uri = new string(buf2);
+			// Each string ends at its first terminating zero, so any terminator or unused tail
+			// characters the library counted in bufLen1 or bufLen2 are dropped.
+			orig_uri = new string(buf1).Split('\0')[0];
+			new_uri = new string(buf2).Split('\0')[0];
 			return CALLALIO_ERROR.SNCERR_NOERROR;
 		}
 	}
