@@ -30,6 +30,6 @@ namespace Sony.CALLALIO.Core
 		/// Both char arrays are passed as pointers to their first element; bufLen gives the element
 		/// count, and null arrays with length 0 are used to query the needed sizes.
 		/// </summary>
-		[DllImport("snccore.dll", EntryPoint="snccGetLastRedirect"     ) ] public static extern                 int  snccGetLastRedirect( int Handle, ref uint code, [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPArray)] char[] buf1, uint bufLen1, ref uint outLen1, [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPArray)] char[] buf2, uint bufLen2, ref uint outLen2 );
+		[DllImport("snccore.dll", EntryPoint="snccGetLastRedirect"     ) ] public static extern                 int  snccGetLastRedirect( int Handle, ref uint code, [System.Runtime.InteropServices.Out, System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPArray)] char[] buf1, uint bufLen1, ref uint outLen1, [System.Runtime.InteropServices.Out, System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPArray)] char[] buf2, uint bufLen2, ref uint outLen2 );
 	}
 }
