@@ -43,7 +43,7 @@ namespace Sony.CALLALIO.CGIWrapper
             {
                 // Elements are contiguous at the marshaled struct size. If that size were 12
                 // bytes, element 2 would start 24 bytes past ptr.
-                IntPtr iptr = (IntPtr)(ptr.ToInt32() + (i * Marshal.SizeOf(typeof(ShutterSpeedType))));
+                IntPtr iptr = (IntPtr)(ptr.ToInt64() + (i * Marshal.SizeOf(typeof(ShutterSpeedType))));
                 list.Add((ShutterSpeedType)Marshal.PtrToStructure(iptr, typeof(ShutterSpeedType)));
             }
             // opts is replaced only after every element has been copied. A failing call never
@@ -1221,7 +1221,7 @@ namespace Sony.CALLALIO.CGIWrapper
             {
                 // Rule i lies i struct sizes past ptr. If an IpFilterRule marshaled to 40 bytes,
                 // rule 3 would start at offset 120.
-                IntPtr iptr = (IntPtr)(ptr.ToInt32() + (i * Marshal.SizeOf(typeof(IpFilterRule))));
+                IntPtr iptr = (IntPtr)(ptr.ToInt64() + (i * Marshal.SizeOf(typeof(IpFilterRule))));
                 // PtrToStructure copies the rule into managed memory. That is why the native array
                 // can be released right after the loop without affecting the list.
                 list.Add((IpFilterRule)Marshal.PtrToStructure(iptr, typeof(IpFilterRule)));
@@ -1288,7 +1288,7 @@ namespace Sony.CALLALIO.CGIWrapper
             for (int i = 0; i < num; i++)
             {
                 // Entries are 4 bytes apart, so entry 5 is read at offset 20.
-                IntPtr iptr = (IntPtr)(ptr.ToInt32() + (i * Marshal.SizeOf(typeof(UInt32))));
+                IntPtr iptr = (IntPtr)(ptr.ToInt64() + (i * Marshal.SizeOf(typeof(UInt32))));
                 // ReadInt32 returns a signed value, and the cast keeps its bits. For example, -1
                 // becomes 4294967295, so numbers above Int32.MaxValue survive the round trip.
                 list.Add((UInt32)Marshal.ReadInt32(iptr));
@@ -1396,7 +1396,7 @@ namespace Sony.CALLALIO.CGIWrapper
             for (int i = 0; i < num; i++)
             {
                 // Rule i starts at ptr plus i times the marshaled IpMangleRule size.
-                IntPtr iptr = (IntPtr)(ptr.ToInt32() + (i * Marshal.SizeOf(typeof(IpMangleRule))));
+                IntPtr iptr = (IntPtr)(ptr.ToInt64() + (i * Marshal.SizeOf(typeof(IpMangleRule))));
                 // Each rule is copied into a managed struct, so releasing the native array
                 // afterward does not affect the list.
                 list.Add((IpMangleRule)Marshal.PtrToStructure(iptr, typeof(IpMangleRule)));
@@ -1458,7 +1458,7 @@ namespace Sony.CALLALIO.CGIWrapper
             for (int i = 0; i < num; i++)
             {
                 // Entries are 4 bytes apart. With num equal to 3, the offsets read are 0, 4 and 8.
-                IntPtr iptr = (IntPtr)(ptr.ToInt32() + (i * Marshal.SizeOf(typeof(UInt32))));
+                IntPtr iptr = (IntPtr)(ptr.ToInt64() + (i * Marshal.SizeOf(typeof(UInt32))));
                 // The signed read is cast to UInt32 without changing its bits.
                 list.Add((UInt32)Marshal.ReadInt32(iptr));
             }
