@@ -313,8 +313,8 @@ namespace Sony.CALLALIO.CGIWrapper
                 // 4 bytes, so element 0 is read at base + 0, element 2 at base + 8 and element 5
                 // at base + 20. ReadInt32 returns a signed value, and the cast back to uint keeps
                 // the bit pattern, so a stored 0xFFFFFFFF comes back as 4294967295 and not as -1.
-                IntPtr ptr = (IntPtr)((int)(uint)(UIntPtr)aString + (i * System.Runtime.InteropServices.Marshal.SizeOf(typeof(uint))));
-                opts.Add((uint)System.Runtime.InteropServices.Marshal.ReadInt32(ptr));
+                IntPtr ptr = IntPtr.Size == 8 ? new IntPtr((long)(ulong)aString) : new IntPtr((int)(uint)aString);
+                opts.Add((uint)System.Runtime.InteropServices.Marshal.ReadInt32(ptr, i * System.Runtime.InteropServices.Marshal.SizeOf(typeof(uint))));
             }
 
             // This release comes after the loop on purpose. Reading any element after it would
