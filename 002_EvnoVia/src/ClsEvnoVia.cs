@@ -126,16 +126,16 @@ namespace EvnoVia
 			}
 
 			GlobalUDP_IN.UDPClient = new UdpClient();
-			GlobalUDP_IN.EP = new IPEndPoint(RemoteAddrIP, (int)PortSocket_IN);
-			IPEndPoint localEndPoint_IN = new IPEndPoint(IPAddress.Any,(int)PortSocket_IN);
+			GlobalUDP_IN.EP = new IPEndPoint(RemoteAddrIP, PortSocket_IN);
+			IPEndPoint localEndPoint_IN = new IPEndPoint(IPAddress.Any,PortSocket_IN);
 			GlobalUDP_IN.UDPClient.Client.Bind(localEndPoint_IN);
 			GlobalUDP_IN.UDPClient.EnableBroadcast=true;
 			GlobalUDP_IN.UDPClient.MulticastLoopback=false;
 			GlobalUDP_IN.UDPClient.BeginReceive ( ReceiveCallback, GlobalUDP_IN );
 
 			GlobalUDP_OUT.UDPClient = new UdpClient();
-			GlobalUDP_OUT.EP = new IPEndPoint(RemoteAddrIP, (int)PortSocket_OUT);
-			IPEndPoint localEndPoint_OUT = new IPEndPoint(IPAddress.Any,(int)PortSocket_OUT);
+			GlobalUDP_OUT.EP = new IPEndPoint(RemoteAddrIP, PortSocket_OUT);
+			IPEndPoint localEndPoint_OUT = new IPEndPoint(IPAddress.Any,PortSocket_OUT);
 			GlobalUDP_OUT.UDPClient.Client.Bind(localEndPoint_OUT);
 			GlobalUDP_OUT.UDPClient.EnableBroadcast=true;
 			GlobalUDP_OUT.UDPClient.MulticastLoopback=false;
@@ -180,7 +180,7 @@ namespace EvnoVia
 					RemoteAddrIP=EPAddress;
 					byte[] s;
 					s = Encoding.ASCII.GetBytes("Recordia>>ThereOK");
-					GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,78));
+					GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 					timer.Change(-1,6000);
 					timerStatus.Change(10000,-1);
 					if ( ConnectionOK != null )
@@ -231,7 +231,7 @@ namespace EvnoVia
 
 					byte[] ss;
 					ss = Encoding.ASCII.GetBytes("Recordia>>ProgOK");
-					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,78));
+					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 					if (frame==0)
 						bufferParametri_Impianto=new byte[dim_frame];
 					else
@@ -283,7 +283,7 @@ namespace EvnoVia
 
 					byte[] ss;
 					ss = Encoding.ASCII.GetBytes("Recordia>>StatusOK");
-					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,78));
+					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 					iStato = StatoConnessione.StandBy;
 					bufferDati_Impianto=new byte[dim_dati];
 					for(short k=0;k<dim_dati;k++)
@@ -335,7 +335,7 @@ namespace EvnoVia
 					{
 						// Tutti i frame sono stati inviati
 						byte[] ss = Encoding.ASCII.GetBytes("Recordia>>NewProg-OK\n");
-						GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,78));
+						GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 						iStato = StatoConnessione.StandBy;
 						LabelCamSent();
 					}
@@ -348,7 +348,7 @@ namespace EvnoVia
 						
 						Array.Copy(byteLabel_Telecamere,addr,ss,28,Len_Prog_Cams_To_Send);
 					
-						GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,78));
+						GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 						iStato=StatoConnessione.StandBy;
 					}
 					timer.Change(-1,6000);
@@ -376,7 +376,7 @@ namespace EvnoVia
 					byte tipo=(byte)(cmd/32);
 					cmd=(byte)(cmd&0x1F);
 					byte[] ss = Encoding.ASCII.GetBytes("Recordia>>CmdOK");
-					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,78));
+					GlobalUDP_OUT.UDPClient.Send(ss,ss.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 					iStato = StatoConnessione.StandBy;
 					CommandReceived((TipoCmdRecordia)tipo,cmd);
 					timer.Change(-1,6000);
@@ -516,7 +516,7 @@ namespace EvnoVia
 			{
 				byte[] s;
 				s = Encoding.ASCII.GetBytes("Recordia>>There Is?");
-				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,78));
+				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 				timer.Change(6000,-1);
 				timerStatus.Change(-1,10000);
 			}
@@ -582,7 +582,7 @@ namespace EvnoVia
 				{
 					byte[] s;
 					s = Encoding.ASCII.GetBytes("Recordia>>ReqProg?");
-					GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,78));
+					GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 					timer.Change(6000,-1);
 					timerStatus.Change(-1,10000);
 				}
@@ -632,7 +632,7 @@ namespace EvnoVia
 			{
 				byte[] s;
 				s = Encoding.ASCII.GetBytes("Recordia>>ReqStatus?");
-				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,78));
+				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 				timer.Change(6000,-1);
 				timerStatus.Change(-1,10000);
 			}
@@ -676,7 +676,7 @@ namespace EvnoVia
 			{
 				byte[] s;
 				s = Encoding.ASCII.GetBytes("Recordia>>NewProgNow");
-				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,78));
+				GlobalUDP_OUT.UDPClient.Send(s,s.Length,new IPEndPoint(RemoteAddrIP,PortSocket_OUT));
 				 timer.Change(6000,-1);
 				timerStatus.Change(-1,10000);
 			}

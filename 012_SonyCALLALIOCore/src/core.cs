@@ -228,7 +228,7 @@ namespace Sony.CALLALIO.Core
 			// First call passes null buffers of length zero to learn the sizes both strings need;
 			// the library is expected to answer SNCERR_INSUFFICIENT_BUFFER and fill bufLen1 and
 			// bufLen2.
-			CALLALIO_ERROR status = helper.MapErrCode(Proxy.snccGetLastRedirect(Handle, ref code, null, (uint)0, ref bufLen1, null, (uint)0, ref bufLen2));
+			CALLALIO_ERROR status = helper.MapErrCode(Proxy.snccGetLastRedirect(Handle, ref code, null, 0, ref bufLen1, null, 0, ref bufLen2));
 			// Any other status, including success on the sizing call, is returned as is, and both
 			// strings stay empty with code as the sizing call left it.
 			if (CALLALIO_ERROR.SNCERR_INSUFFICIENT_BUFFER != status) return status;
