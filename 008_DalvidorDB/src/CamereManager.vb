@@ -91,8 +91,7 @@ Public Class CamereManager
             query = "SELECT DISTINCT * FROM LOG_RECORDING WHERE YEAR(STARTTIME)>1990 AND YEAR(ENDTIME)>1990"
         End If
         Dim acc As New AccessoDati
-        Dim dss As DataSet = acc.LeggiDati(query, False, "LOG_RECORDING")
-        Return dss
+        Return acc.LeggiDati(query, False, "LOG_RECORDING")
     End Function
 
     Public Shared Function GetLastRec(CAMERA_ID As Integer) As DataSet
@@ -106,13 +105,13 @@ Public Class CamereManager
         Return acc.LeggiDati("SELECT TOP 1 * FROM LOG_RECORDING WHERE CAMERA_ID=" & CAMERA_ID & " AND YEAR(STARTTIME)>1990 AND YEAR(ENDTIME)>1990 AND STARTTIME<ENDTIME AND (EVENT_ID=3 OR EVENT_ID=4) ORDER BY STARTTIME DESC", False, "LOG_RECORDING")
     End Function
     Public Shared Function GetLastRecEvent(CAMERA_ID As Integer) As DataSet
-        Dim acc As DataSet = GetLastRecEventOnly(CAMERA_ID)
+        Dim ds As DataSet = GetLastRecEventOnly(CAMERA_ID)
         ' Prefers the latest recording with EVENT_ID 3 or 4, and falls back to the latest of any
         ' kind when there is none.
-        If acc Is Nothing OrElse acc.Tables.Count = 0 OrElse acc.Tables(0).Rows.Count = 0 Then
+        If ds Is Nothing OrElse ds.Tables.Count = 0 OrElse ds.Tables(0).Rows.Count = 0 Then
             Return GetLastRec(CAMERA_ID)
         Else
-            Return acc
+            Return ds
         End If
     End Function
 

@@ -8,27 +8,27 @@ Public Class Serializza
 
         ' XmlSerializer cannot write an IDictionary directly, so each pair is copied into an
         ' Entry and the list is what gets written.
-        Dim enties As List(Of Entry) = New List(Of Entry)(dictionary.Count)
+        Dim entries As List(Of Entry) = New List(Of Entry)(dictionary.Count)
         Dim key As Object
         For Each key In dictionary.Keys
-            enties.Add(New Entry(key, dictionary(key)))
+            entries.Add(New Entry(key, dictionary(key)))
         Next key
 
         Dim xs As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(List(Of Entry)))
-        xs.Serialize(writer, enties)
+        xs.Serialize(writer, entries)
 
     End Sub
 
     Shared Sub Serialize(ByVal streamW As System.IO.Stream, ByVal dictionary As System.Collections.IDictionary)
 
-        Dim enties As List(Of Entry) = New List(Of Entry)(dictionary.Count)
+        Dim entries As List(Of Entry) = New List(Of Entry)(dictionary.Count)
         Dim key As Object
         For Each key In dictionary.Keys
-            enties.Add(New Entry(key, dictionary(key)))
+            entries.Add(New Entry(key, dictionary(key)))
         Next key
 
         Dim xs As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(List(Of Entry)))
-        xs.Serialize(streamW, enties)
+        xs.Serialize(streamW, entries)
 
     End Sub
 

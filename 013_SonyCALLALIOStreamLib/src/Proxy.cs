@@ -218,7 +218,7 @@ namespace Sony.CALLALIO.StreamLib
 
         [DllImport("sncstrm.dll")]
         public static extern int callalioEnableAudioPlay(
-            int Hanble,
+            int Handle,
             Boolean Enable);
 
         [DllImport("sncstrm.dll")]

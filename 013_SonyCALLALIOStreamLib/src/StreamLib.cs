@@ -411,10 +411,10 @@ namespace Sony.CALLALIO.StreamLib
                 Enable));
         }
 
-        public static CALLALIO_ERROR EnableAudioPlay(int Hanble, Boolean Enable)
+        public static CALLALIO_ERROR EnableAudioPlay(int Handle, Boolean Enable)
         {
             return helper.MapErrCode(Proxy.callalioEnableAudioPlay(
-                Hanble,
+                Handle,
                 Enable));
         }
 

@@ -193,10 +193,10 @@ Public Class RecodingVideo
             If nFrame IsNot Nothing AndAlso immInLettura.WaitOne(30) Then
                 ' Width is zero only before the first accepted frame, so that frame starts the
                 ' writer with its own size.
-                Dim oHeight As Integer = dwWidth
+                Dim oWidth As Integer = dwWidth
                 dwWidth = nFrame.Size.Width
                 dwHeight = nFrame.Size.Height
-                If oHeight = 0 Then
+                If oWidth = 0 Then
                     AvviaRec()
                 End If
                 Try
