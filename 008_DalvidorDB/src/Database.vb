@@ -88,7 +88,7 @@ Public Class TypeCheck
         If TypeOf o Is String Then
             ' Only "-1" (VB's True) and "1" are true. "True", "0" and any other string give
             ' False.
-            Return CBool(If(o = "-1" OrElse o = "1", True, False))
+            Return If(o = "-1" OrElse o = "1", True, False)
         ElseIf TypeOf o Is Boolean Then
             Return CBool(o)
         Else

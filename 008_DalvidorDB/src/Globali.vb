@@ -277,8 +277,7 @@ Public Class Globali
         ' Ticks are counted from 1 January of year 1, so "HH:mm" on 1h30m gives "01:30", but a
         ' 1-day span formats "dd" as "02". A negative TimeSpan throws.
         Dim dt As DateTime = New DateTime(timeSpan.Ticks)
-        Dim dst As DateTime = dt
-        Return dst.ToString(format)
+        Return dt.ToString(format)
     End Function
 #End Region
 
@@ -324,7 +323,7 @@ Public Class Globali
                 ' ShortName and LongName are kept, but the empty Codice alone makes IsAutenticato
                 ' return False.
                 Utente.Codice = String.Empty
-                Utente.ruolo = 0
+                Utente.ruolo = Globali.Ruolo.Nessuno
                 Utente.Telecamere = 0
                 Utente.TelecamereID = New ArrayList
                 Utente.id = 0
@@ -374,7 +373,7 @@ Public Class Globali
                             Utente.LongName = TypeCheck.CNullS(.Item("LongName"))
                             Utente.ruolo = TypeCheck.CNullI(.Item("n"))
                             Utente.id = TypeCheck.CNullI(.Item("ID_Code"))
-                            Utente.Telecamere = CLng(TypeCheck.CNullL(.Item("Telecamere")))
+                            Utente.Telecamere = TypeCheck.CNullL(.Item("Telecamere"))
                             Utente.TelecamereID.Clear()
                             Try
                                 ' Ids are ";"-separated; empty pieces are skipped, and a
@@ -414,7 +413,7 @@ Public Class Globali
                             Utente.LongName = TypeCheck.CNullS(.Item("LongName"))
                             Utente.ruolo = TypeCheck.CNullI(.Item("n"))
                             Utente.id = TypeCheck.CNullI(.Item("ID_Code"))
-                            Utente.Telecamere = CLng(TypeCheck.CNullL(.Item("Telecamere")))
+                            Utente.Telecamere = TypeCheck.CNullL(.Item("Telecamere"))
                             Utente.TelecamereID.Clear()
                             Try
                                 Dim list() As String = TypeCheck.CNullS(.Item("TelecamereID")).Split(";")
@@ -495,7 +494,7 @@ Public Class Globali
                                     Utente.LongName = TypeCheck.CNullS(.Item("LongName"))
                                     Utente.ruolo = TypeCheck.CNullI(.Item("n"))
                                     Utente.id = TypeCheck.CNullI(.Item("ID_Code"))
-                                    Utente.Telecamere = CLng(TypeCheck.CNullL(.Item("Telecamere")))
+                                    Utente.Telecamere = TypeCheck.CNullL(.Item("Telecamere"))
                                     Utente.TelecamereID.Clear()
                                     Try
                                         Dim list() As String = TypeCheck.CNullS(.Item("TelecamereID")).Split(";")

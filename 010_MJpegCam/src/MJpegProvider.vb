@@ -44,9 +44,8 @@ Public Class MJpegProvider
   End Property
 
   Public Function GetPnlSett(ByVal dati As System.Collections.Hashtable, ByVal rw As System.Data.DataRow) As System.Windows.Forms.Control Implements Dalvidor.SorgenteVideo.IVideoProvider.GetPnlSett
-    Dim pnl As Windows.Forms.Control
-    pnl = New pnlImpostazioni
-    CType(pnl, pnlImpostazioni).CameraRow = rw
+    Dim pnl As New pnlImpostazioni
+    pnl.CameraRow = rw
     Return pnl
   End Function
 

@@ -101,8 +101,7 @@ Public Class SonyProvider
             Dim dic As New Hashtable
             Dim cams As ArrayList = FIndIp.Trova
             Dim al As New ArrayList()
-            For Each camera As Discovery.DeviceProfile In cams
-                Dim de As Discovery.DeviceProfile = DirectCast(camera, Discovery.DeviceProfile)
+            For Each de As Discovery.DeviceProfile In cams
 
                 Dim dicCam As New Hashtable
                 dicCam("IP") = de.connect_info_.ip_addr_.ToString

@@ -84,7 +84,7 @@ Public Class VerificaSpazioDisco
                                     ' collides, the file is left out of this pass. The offsets
                                     ' can reorder files created within about 100 ms of each
                                     ' other.
-                                    filesFINAL.Add(f.CreationTime.AddMilliseconds(CType(New Random, Random).Next(1, 99)), f)
+                                    filesFINAL.Add(f.CreationTime.AddMilliseconds(New Random().Next(1, 99)), f)
                                 Catch ex2 As Exception
 
                                 End Try
@@ -222,7 +222,7 @@ Public Class VerificaSpazioDisco
                         Catch ex As Exception
                             i += 1
                             Try
-                                filesFINAL.Add(f.CreationTime.AddMilliseconds(CType(New Random, Random).Next(1, 99)), f)
+                                filesFINAL.Add(f.CreationTime.AddMilliseconds(New Random().Next(1, 99)), f)
                             Catch ex2 As Exception
 
                             End Try

@@ -15,8 +15,7 @@ Public Class Crypto
 
         Dim m = New RijndaelManaged With {.KeySize = 256, .BlockSize = 256, .Key = Text.Encoding.ASCII.GetBytes(chiave), .IV = Text.Encoding.ASCII.GetBytes(iv)}
 
-        Dim s1 As Byte() = s
-        Dim cryptedData As Byte() = m.CreateEncryptor().TransformFinalBlock(s1, 0, length)
+        Dim cryptedData As Byte() = m.CreateEncryptor().TransformFinalBlock(s, 0, length)
 
         Return cryptedData
     End Function
@@ -74,8 +73,7 @@ Public Class Crypto
     Public Shared Function decode(ByVal s As Byte()) As String
         If s Is Nothing OrElse s.Length = 0 Then Return ""
         Dim m = New RijndaelManaged With {.KeySize = 256, .BlockSize = 256, .Key = Text.Encoding.ASCII.GetBytes(chiave), .IV = Text.Encoding.ASCII.GetBytes(iv)}
-        Dim s1 As Byte() = s
-        Dim decodedData As Byte() = m.CreateDecryptor().TransformFinalBlock(s1, 0, s1.Length)
+        Dim decodedData As Byte() = m.CreateDecryptor().TransformFinalBlock(s, 0, s.Length)
         Return Text.Encoding.UTF8.GetString(decodedData)
     End Function
 End Class
