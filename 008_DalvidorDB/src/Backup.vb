@@ -112,13 +112,13 @@ Public Class Backup
                         Select Case I
                             Case 0
                                 Select Case stato(I)
-                                    Case 4
+                                    Case StatoBackup.avviato
                                         RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.avviato, "Backup avviato...", New Exception("noclient")))
-                                    Case 3
+                                    Case StatoBackup.errore
                                         RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.errore, "BACKUP FALLITO: Si è verificato un errore!", New Exception("noclient")))
-                                    Case 1
+                                    Case StatoBackup.nobackup
                                         RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.nobackup, "Percorso di backup non definito", New Exception("noclient")))
-                                    Case 2
+                                    Case StatoBackup.successo
                                         RaiseEvent BackupConcluso(New BackupEventArgs(StatoBackup.successo, "Backup concluso con successo", New Exception("noclient")))
                                 End Select
                             Case 1

@@ -204,8 +204,7 @@ Public NotInheritable Class NativeMethods
             ' lost.
             ExitWindowsEx(EWX_REBOOT Or EWX_FORCE, &HFFFF)
         Else
-            ' 7 is EWX_SHUTDOWN Or EWX_REBOOT Or EWX_FORCE (1 + 2 + 4).
-            ExitWindowsEx(7, &HFFFF)
+            ExitWindowsEx(EWX_SHUTDOWN Or EWX_REBOOT Or EWX_FORCE, &HFFFF)
         End If
     End Sub
 
@@ -231,8 +230,7 @@ Public NotInheritable Class NativeMethods
                 MyTokPriv, lBufferNeeded)
             ExitWindowsEx(EWX_SHUTDOWN Or EWX_FORCE, &HFFFF)
         Else
-            ' 5 is EWX_SHUTDOWN Or EWX_FORCE (1 + 4), the same value passed on NT.
-            ExitWindowsEx(5, &HFFFF)
+            ExitWindowsEx(EWX_SHUTDOWN Or EWX_FORCE, &HFFFF)
         End If
     End Sub
 #End Region

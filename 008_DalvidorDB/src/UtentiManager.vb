@@ -49,8 +49,8 @@ Public Class UtentiManager
         If dsSchema IsNot Nothing AndAlso dsSchema.Tables.Count > 0 AndAlso dsSchema.Tables(0).Rows.Count = 0 Then
             ' CreaUtente encodes with the flag as it stood before this call; it is recomputed only
             ' after the reread.
-            CreaUtente("Master", "Master", "123456", True, -1, String.Empty, 2, True)
-            CreaUtente("Tecnico", "Tecnico", "000000", True, 0, String.Empty, 1, True)
+            CreaUtente("Master", "Master", "123456", True, -1, String.Empty, Globali.Ruolo.Amministratore, True)
+            CreaUtente("Tecnico", "Tecnico", "000000", True, 0, String.Empty, Globali.Ruolo.Tecnico, True)
             ' New parameter instances for the second read, since a SqlParameter cannot belong to
             ' two parameter collections.
             param = {New SqlParameter("@abilitato", True)}

@@ -354,7 +354,7 @@ Public Class Playback
         If _stopping Then Exit Sub
 
         Try
-            If dwdataType = 1 Then
+            If dwdataType = enDwdataType.vResolution Then
                 Me.len = len
                 Me.dwWidth = media.Width
                 Me.dwHeight = media.Height

@@ -408,7 +408,7 @@ Public Class PlaybackCTL
                     If Me.dib.bmiHeader.biSizeImage = 0 Then
                         Call Utility.mf_PrepareDibBuffer(Me.dib, CInt(Me.dwWidth), CInt(Me.dwHeight))
                     End If
-                    Me.dib.bmiHeader.biSizeImage = FFmpeg.avpicture_get_size(3, CInt(Me.dwWidth), CInt(Me.dwHeight))
+                    Me.dib.bmiHeader.biSizeImage = FFmpeg.avpicture_get_size(FFmpeg.PixelFormat.PIX_FMT_BGR24, CInt(Me.dwWidth), CInt(Me.dwHeight))
 
                     ' pbuf is the same pointer handed to the control and to LeggiImmagine; the
                     ' frame bytes are not copied here.

@@ -299,7 +299,7 @@ Namespace Tao.FFmpeg
         ''' </summary>
         Public Shared Function avpicture_get_size(ByVal pix_fmt As PixelFormat, ByVal width As Integer, ByVal height As Integer) As Integer
             Select Case pix_fmt
-                Case 0
+                Case PixelFormat.PIX_FMT_YUV420P
                     Return width * height + 2 * (((width + 1) \ 2) * ((height + 1) \ 2))
                 Case 2, 3
                     Return width * height * 3

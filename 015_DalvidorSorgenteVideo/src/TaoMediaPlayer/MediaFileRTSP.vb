@@ -58,7 +58,7 @@ Namespace TaoMediaPlayer
 
         Dim locker As New Object()
         Private formatContext As FFmpeg.AVFormatContext
-        Private m_Codec_ID As FFmpeg.CodecID = 0
+        Private m_Codec_ID As FFmpeg.CodecID = FFmpeg.CodecID.CODEC_ID_NONE
 
         Public ReadOnly Property Codec_ID() As FFmpeg.CodecID
             Get
