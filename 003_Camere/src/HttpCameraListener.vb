@@ -923,9 +923,7 @@ Partial Public Class HttpCameraListener
 			Dim h As SortedListEx = IpCameraInit.IPCamere
 			If Not h Is Nothing AndAlso Not h(camid) Is Nothing Then
 				Dim ipc As ICameraIP = h(camid)
-				Dim ipt As iPTZ = ipc.GetPnlPTZ
-
-				Return ipt
+				Return ipc.GetPnlPTZ
 			End If
 		Catch ex As Exception
 			ShowInLog("HttpCameraListener:GetPnlPTZ", ex, "Sistema", "Camere Service")
@@ -1169,7 +1167,7 @@ Partial Public Class HttpCameraListener
 
 			context.Response.StatusCode = 200
 
-			Dim latin1 As New ASCIIEncoding()
+			Dim ascii As New ASCIIEncoding()
 
 			context.Response.Headers("Cache-Control") = "No-cache"
 			context.Response.Headers("Pragma") = "no-cache"
@@ -1184,7 +1182,7 @@ Partial Public Class HttpCameraListener
 				Dim tmphead As Byte()
 				Try
 					context.Response.ContentType = "multipart/x-mixed-replace; boundary=--recordia"
-					tmphead = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
+					tmphead = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
 					context.Response.OutputStream.Write(tmphead, 0, tmphead.Length)
 					context.Response.OutputStream.Write(myerrdata, 0, myerrdata.Length)
 				Catch ex As Exception
@@ -1308,7 +1306,7 @@ Partial Public Class HttpCameraListener
 							End Using
 
 							Try
-								Dim imagebytes As Byte() = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
+								Dim imagebytes As Byte() = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
 								context.Response.OutputStream.Write(imagebytes, 0, imagebytes.Length)
 
 								memstream.WriteTo(context.Response.OutputStream)
@@ -1378,7 +1376,7 @@ Partial Public Class HttpCameraListener
 								End If
 
 								Try
-									Dim imagebytes As Byte() = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
+									Dim imagebytes As Byte() = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
 									context.Response.OutputStream.Write(imagebytes, 0, imagebytes.Length)
 									memstream.WriteTo(context.Response.OutputStream)
 								Catch ex As Exception
@@ -1434,7 +1432,7 @@ Partial Public Class HttpCameraListener
 
 								Try
 
-									Dim imagebytes As Byte() = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
+									Dim imagebytes As Byte() = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", memstream.Length, vbCrLf, vbCrLf))
 									context.Response.OutputStream.Write(imagebytes, 0, imagebytes.Length)
 									memstream.WriteTo(context.Response.OutputStream)
 								Catch ex As Exception
@@ -1445,7 +1443,7 @@ Partial Public Class HttpCameraListener
 						Else
 							Dim myerrdata As Byte() = Utility.createBMP(resolution, (IIf(LCamere.Count = 0, "Nessuna telecamera attiva.", "Telecamera non attiva.") & vbCrLf & vbCrLf & DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss")))
 							Try
-								Dim tmphead As Byte() = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
+								Dim tmphead As Byte() = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
 								context.Response.OutputStream.Write(tmphead, 0, tmphead.Length)
 								context.Response.OutputStream.Write(myerrdata, 0, myerrdata.Length)
 							Catch ex As Exception
@@ -1456,7 +1454,7 @@ Partial Public Class HttpCameraListener
 				Catch ex As Exception
 					Dim myerrdata As Byte() = Utility.createBMP(resolution, ex.Message)
 					Try
-						Dim tmphead As Byte() = latin1.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
+						Dim tmphead As Byte() = ascii.GetBytes(String.Concat(vbCrLf, "--recordia", vbCrLf, "Content-Type: image/jpeg", vbCrLf, "Content-Length: ", myerrdata.Length, vbCrLf, vbCrLf))
 						context.Response.OutputStream.Write(tmphead, 0, tmphead.Length)
 						context.Response.OutputStream.Write(myerrdata, 0, myerrdata.Length)
 					Catch ex2 As Exception
@@ -1491,7 +1489,7 @@ Partial Public Class HttpCameraListener
 
 			context.Response.StatusCode = 200
 
-			Dim latin1 As New ASCIIEncoding()
+			Dim ascii As New ASCIIEncoding()
 
 			context.Response.Headers("Cache-Control") = "No-cache"
 			context.Response.Headers("Pragma") = "no-cache"

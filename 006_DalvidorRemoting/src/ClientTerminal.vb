@@ -11,12 +11,12 @@ Public Class ClientTerminal
         Dim serverFormatterSink As New Channels.BinaryServerFormatterSinkProvider()
         serverFormatterSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full
         Dim clientFormatterSink As New Channels.BinaryClientFormatterSinkProvider()
-        Dim httpProps As Collections.Hashtable
-        httpProps = New Collections.Hashtable()
-        httpProps("name") = RemotingChannelName
-        httpProps("port") = 0
-        httpProps("rejectRemoteRequests") = "true"
-        m_Channel = New Channels.Tcp.TcpChannel(httpProps, clientFormatterSink, serverFormatterSink)
+        Dim props As Collections.Hashtable
+        props = New Collections.Hashtable()
+        props("name") = RemotingChannelName
+        props("port") = 0
+        props("rejectRemoteRequests") = "true"
+        m_Channel = New Channels.Tcp.TcpChannel(props, clientFormatterSink, serverFormatterSink)
 
         ChannelServices.RegisterChannel(m_Channel, False)
         Dim url As String = String.Format("tcp://{0}:{1}/RemotingRecordiaObj", serverName, port)

@@ -11,12 +11,12 @@ Public Class ServerTerminal
         serverFormatterSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full
         Dim clientFormatterSink As New Channels.BinaryClientFormatterSinkProvider()
 
-        Dim httpProps As Collections.Hashtable
-        httpProps = New Collections.Hashtable()
-        httpProps("port") = port
-        httpProps("name") = RemotingChannelName
-        httpProps("rejectRemoteRequests") = "true"
-        m_Channel = New Channels.Tcp.TcpChannel(httpProps, clientFormatterSink, serverFormatterSink)
+        Dim props As Collections.Hashtable
+        props = New Collections.Hashtable()
+        props("port") = port
+        props("name") = RemotingChannelName
+        props("rejectRemoteRequests") = "true"
+        m_Channel = New Channels.Tcp.TcpChannel(props, clientFormatterSink, serverFormatterSink)
 
         ChannelServices.RegisterChannel(m_Channel, False)
 

@@ -49,12 +49,12 @@ Public Class AudioManager
                     _lista = GetList()
                 End If
                 Dim nEnum As IDictionaryEnumerator = _lista.GetEnumerator()
-                Dim unemployee As DictionaryEntry
+                Dim voce As DictionaryEntry
 
                 While nEnum.MoveNext()
-                    unemployee = nEnum.Current
-                    If IsNumeric(unemployee.Key) AndAlso TypeOf (unemployee.Value) Is Canzone Then
-                        ret &= String.Format("<div onclick='PlayID({0});'>{1}</div>", CType(unemployee.Key, Integer) + 1000, Path.GetFileNameWithoutExtension(CType(unemployee.Value, Canzone).FileName))
+                    voce = nEnum.Current
+                    If IsNumeric(voce.Key) AndAlso TypeOf (voce.Value) Is Canzone Then
+                        ret &= String.Format("<div onclick='PlayID({0});'>{1}</div>", CType(voce.Key, Integer) + 1000, Path.GetFileNameWithoutExtension(CType(voce.Value, Canzone).FileName))
                     End If
                 End While
             Catch ex As Exception

@@ -130,7 +130,7 @@ Public Class Domotica
             Dim stato As Byte = obj(1)
 
             Dim com As Comando
-            Dim Delay As Integer
+            Dim tipo As Integer
 
             If comandiDS Is Nothing Then CaricaComandi()
             If usciteDS Is Nothing Then CaricaUscite()
@@ -143,17 +143,17 @@ Public Class Domotica
                     cmds = comandiIng.FindRows(input)
                 End SyncLock
                 For Each cmd As Data.DataRowView In cmds
-                    Delay = CNullI(cmd("cmdTipo"))
+                    tipo = CNullI(cmd("cmdTipo"))
                     '1: Tapparelle apri/stop/chiudi
                     '2: Toggle luce
                     '3: Toggle Cond
                     Try
-                        ' Delay holds cmdTipo here. For a toggle light (2) with stato 1, no event
+                        ' For a toggle light (2) with stato 1, no event
                         ' is raised and the output is left alone; it acts only on other stato
                         ' values.
-                        If stato <> 1 OrElse Delay <> 2 Then
+                        If stato <> 1 OrElse tipo <> 2 Then
                             com = New Comando(CNullI(cmd("codComando")), CNullS(cmd("comDescrizione")), CNullI(cmd("Ingresso")), _
-                                              CNullI(cmd("Uscita")), CNullI(cmd("Ambiente")), Delay, CNullI(cmd("Gruppo")))
+                                              CNullI(cmd("Uscita")), CNullI(cmd("Ambiente")), tipo, CNullI(cmd("Gruppo")))
                             ' Raised on a thread-pool thread, so handlers that touch Windows Forms
                             ' controls must marshal to the UI thread. Exceptions from handlers are
                             ' swallowed so the output is still driven.
@@ -162,7 +162,7 @@ Public Class Domotica
                     Catch ex As Exception
 
                     End Try
-                    If stato = 1 AndAlso Delay = 2 Then
+                    If stato = 1 AndAlso tipo = 2 Then
                         Continue For
                     End If
                     Dim codUscita As Integer = CNullI(cmd("Uscita"))
@@ -173,7 +173,7 @@ Public Class Domotica
 
                     ' Monitor sequence: sends 117 command 16 and 113 command 3 now; Ricommuta
                     ' later restores the previous 113 selection.
-                    If CNullS(cmd("comDescrizione")).ToLower = "<monitor>" AndAlso Delay = 2 Then
+                    If CNullS(cmd("comDescrizione")).ToLower = "<monitor>" AndAlso tipo = 2 Then
 
                         Dim thriccommuta As New Thread(AddressOf Ricommuta)
                         ' Marked as background so a pending sequence does not keep the process
@@ -369,8 +369,8 @@ Public Class Domotica
 
                 Dim asso As Integer = 0
                 'GESTIONE DEI GRUPPI
-                If CNullI(Gruppo) > 0 Then
-                    Using dvGrp As New Data.DataView(comandiDS.Tables(0), "Gruppo=" & CNullI(Gruppo), "Gruppo", Data.DataViewRowState.CurrentRows)
+                If Gruppo > 0 Then
+                    Using dvGrp As New Data.DataView(comandiDS.Tables(0), "Gruppo=" & Gruppo, "Gruppo", Data.DataViewRowState.CurrentRows)
                         For Each r As Data.DataRowView In dvGrp
                             If CNullI(r("Uscita")) <> Uscita Then
                                 asso = CNullI(r("Uscita"))
