@@ -105,7 +105,7 @@ Public Class ZalvaRelProvider
 
 
     Public Function GetPnlSett(ByVal dati As Hashtable, ByVal rw As DataRow) As System.Windows.Forms.Control Implements IVideoProvider.GetPnlSett
-        Dim pnl As System.Windows.Forms.Control
+        Dim pnl As pnlImpostazioni
         Try
             If Not dati Is Nothing Then
                 ' Data from another brand, or with no Marca entry, is dropped so the settings
@@ -116,8 +116,8 @@ Public Class ZalvaRelProvider
             End If
 
             pnl = New pnlImpostazioni
-            CType(pnl, pnlImpostazioni).DatiIniziali = dati
-            CType(pnl, pnlImpostazioni).CameraRow = rw
+            pnl.DatiIniziali = dati
+            pnl.CameraRow = rw
 
         Catch ex As Exception
             ShowInLog("ZalvaRelProvider-GetPnlSett", ex, "Sistema", "ZalvaRel")
@@ -127,15 +127,15 @@ Public Class ZalvaRelProvider
         Return pnl
     End Function
     Public Function GetPnlPTZ(ByVal dati As Hashtable, ByVal rw As System.Data.DataRow) As System.Windows.Forms.Control Implements IVideoProvider.GetPnlPTZ
-        Dim pnlPTZcar As System.Windows.Forms.Control = Nothing
+        Dim pnlPTZcar As pnlPTZ = Nothing
         Try
             ' Without a camera row no panel is built and Nothing is returned.
             If Not rw Is Nothing Then
                 pnlPTZcar = New pnlPTZ
-                CType(pnlPTZcar, pnlPTZ).setPnlPTZ()
-                CType(pnlPTZcar, pnlPTZ).h = IntPtr.Zero
-                CType(pnlPTZcar, pnlPTZ).CameraID = TypeCheck.CNullI(rw("CAMERA_ID"))
-                CType(pnlPTZcar, pnlPTZ).link = String.Empty
+                pnlPTZcar.setPnlPTZ()
+                pnlPTZcar.h = IntPtr.Zero
+                pnlPTZcar.CameraID = TypeCheck.CNullI(rw("CAMERA_ID"))
+                pnlPTZcar.link = String.Empty
             End If
         Catch ex As Exception
             ShowInLog("ZalvaRelProvider-GetPnlPTZ", ex, "Sistema", "ZalvaRel")
@@ -326,12 +326,10 @@ Public Class MulticastConnection
     End Function
 
     Public Function SetRecvTimeout(ByVal milliseconds As Integer) As Boolean
-        Dim ti As Integer = milliseconds
-
         Try
 
             ' Fails and returns False when the socket is Nothing or already closed.
-            m_soMySocket.ReceiveTimeout = ti
+            m_soMySocket.ReceiveTimeout = milliseconds
 
             Return True
         Catch ex As Exception

@@ -274,7 +274,7 @@ Public Class pnlPTZ
         If ptzSCAN.Enabled Then
             ptzSCAN.BackgroundImage = My.Resources.ptzSCAN
             ' SCAN acts on release and toggles between start and stop on each press.
-            MovePTZ(CType(iPTZ.PTZ_MOVE_OPERATION.SCAN, iPTZ.PTZ_MOVE_OPERATION), _speedPan, _speedTilt)
+            MovePTZ(iPTZ.PTZ_MOVE_OPERATION.SCAN, _speedPan, _speedTilt)
         End If
     End Sub
 

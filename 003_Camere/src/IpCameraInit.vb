@@ -124,7 +124,7 @@ Public Class IpCameraInit
                         ' devices gives 16 slots; with 5 analog rows already stored, 11 new rows
                         ' are inserted. Running this again with no new devices inserts nothing.
                         For numCams = 1 To ListCount
-                            For analogCam = 0 To Math.Max(CInt((Crossbar * 4) - 1), 0)
+                            For analogCam = 0 To Math.Max((Crossbar * 4) - 1, 0)
                                 Analogiche -= 1
 
                                 If Analogiche < 0 Then
@@ -406,7 +406,7 @@ Public Class IpCameraInit
                 If ServerData IsNot Nothing AndAlso CInt(rw("CAMERA_ID")) >= 0 AndAlso CNullI(rw("TipoConnessione")) >= 0 AndAlso IsAutenticato() Then
                     ' Access is granted to role 1, to users whose Telecamere is -1, or when this
                     ' CAMERA_ID is in the user's list.
-                    If Utente.ruolo = 1 OrElse Utente.Telecamere = -1 OrElse Utente.TelecamereID.Contains(CType(rw("CAMERA_ID"), Integer)) Then
+                    If Utente.ruolo = Ruolo.Tecnico OrElse Utente.Telecamere = -1 OrElse Utente.TelecamereID.Contains(CType(rw("CAMERA_ID"), Integer)) Then
                         If CNullS(rw("PRODUCT_ID")).ToLower.StartsWith("acm") OrElse CNullS(rw("PRODUCT_ID")).ToLower.StartsWith("acd") OrElse CNullS(rw("PRODUCT_ID")).ToLower.StartsWith("tcm") OrElse CNullS(rw("PRODUCT_ID")).ToLower.StartsWith("tcd") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("analog") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("mjpeg") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("rtsp") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("demo") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("dorrira") OrElse rw("PRODUCT_ID").ToString.ToLower.StartsWith("callalio") Then
 
 

@@ -219,15 +219,15 @@ Public Class clsSessione
                                 ' Type 1 is matched on the camera ID. Types 2 and 3 test the
                                 ' camera's area mask, and every other type tests its zone mask.
                                 Select Case ide
-                                    Case 1
+                                    Case Eventi.Motion
                                         cAree = 0
-                                    Case 2, 3
+                                    Case Eventi.Manomissione, Eventi.Allarme
                                         cAree = areeCamera
                                     Case Else
                                         cAree = zoneCamera
                                 End Select
                                 Dim show As Boolean = False
-                                If ide = 1 Then
+                                If ide = Eventi.Motion Then
                                     If cam.CameraID = idz Then show = True
                                 Else
                                     ' idz is a bit index. For idz = 3 the mask is 8, so the event
@@ -247,7 +247,7 @@ Public Class clsSessione
                                         g.FillRectangle(br, ix, jx, 8, sampleHeight)
                                     End If
                                     ' Type 5 gets a white outline and all others black.
-                                    If ide = 5 Then
+                                    If ide = Eventi.LogManuali Then
                                         g.DrawRectangle(Drawing.Pens.White, ix, jx, 8, sampleHeight)
                                     Else
                                         g.DrawRectangle(Drawing.Pens.Black, ix, jx, 8, sampleHeight)

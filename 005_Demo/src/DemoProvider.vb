@@ -45,8 +45,8 @@ Public Class DemoProvider
         End Get
     End Property
     Function GetPnlSett(ByVal dati As System.Collections.Hashtable, ByVal rw As System.Data.DataRow) As System.Windows.Forms.Control Implements Dalvidor.SorgenteVideo.IVideoProvider.GetPnlSett
-        Dim pnl As Control = New Demo.pnlImpostazioni
-        CType(pnl, pnlImpostazioni).CameraRow = rw
+        Dim pnl As New pnlImpostazioni
+        pnl.CameraRow = rw
         Return pnl
     End Function
     ''' <summary>
