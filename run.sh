@@ -1,12 +1,12 @@
 #!/usr/bin/env bash
-# Starts the program (003_Camere) from bin/ with what it needs from stubs/: builds it if needed,
+# Starts the program (Camere) from bin/ with what it needs from stubs/: builds it if needed,
 # starts the SQL Server stand-in on the port of ConnectionString in settings.xml (data in
 # bin/Dalvidor.db, a new file gets the schema), adds a Demo camera row when there is none, then
 # opens Form1 (under xvfb-run when there is no DISPLAY). The web server listens on HttpIP:HttpPort.
 set -euo pipefail
 cd "$(dirname "$0")"
 [ -f bin/Camere.exe ] && [ -f bin/SqlServer.exe ] ||
-  { dotnet build 003_Camere/src/Camere.vbproj && dotnet build stubs/SqlServer/SqlServer.csproj; }
+  { dotnet build Camere/Camere.vbproj && dotnet build stubs/SqlServer/SqlServer.csproj; }
 cd bin
 export MONO_IOMAP=all
 porta=$(sed -n 's/.*Data Source=[^,<]*,\([0-9]*\).*/\1/p' settings.xml)

@@ -1,4 +1,4 @@
-' Example for the home automation library of 007_DalvidorDomotica, doing a host's part only:
+' Example for the home automation library of Dalvidor.Domotica, doing a host's part only:
 ' it starts the SQL Server stand-in, sets up the rows of Uscite and Comandi, creates the board control
 ' (on the board stand-in of stubs/IRWdt), Domotica and the audio playlist, then presses inputs of the
 ' board, runs a scenario, sends an IR code and plays the playlist, printing what the library did.

@@ -1,4 +1,4 @@
-// Example for the panel client of 002_EvnoVia, doing the caller's part only: it connects to
+// Example for the panel client of EvnoVia, doing the caller's part only: it connects to
 // the panel whose address is its argument, downloads the configuration and the status, sends the
 // camera labels, and prints what the library did and the commands the panel sent, until the status
 // has been polled once more. Run it with examples/EvnoVia/run.sh.

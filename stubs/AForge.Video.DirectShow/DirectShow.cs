@@ -1,5 +1,5 @@
 // Stand-in for the libraries AForge.Video and AForge.Video.DirectShow, which are not served, and for
-// DirectShow, which is not here: only the members that 004_AnalogCam uses. The video capture devices
+// DirectShow, which is not here: only the members that AnalogCam uses. The video capture devices
 // are the ones the environment variable AFORGE_VIDEO_DEVICES lists, by name, separated by ';'
 // (none when it is not set). A started device generates its frames itself: each frame is filled
 // with the colour of the crossbar input it comes from (Palette, input 0 when none is set).

@@ -1,4 +1,4 @@
-// Stand-in for the alarm / automation control panel that 002_EvnoVia's ClsEvnoVia talks to over UDP
+// Stand-in for the alarm / automation control panel that EvnoVia's ClsEvnoVia talks to over UDP
 // (no panel exists here). It speaks the panel's side of that protocol: it listens on UDP port 78 and
 // answers the client's port 79 with its identification, its configuration block (in frames), its
 // status block, pulls the camera labels that the client pushes, and prints them. It answers in the

@@ -1,5 +1,5 @@
 // Stand-in for DirectShowLib, the .NET binding of DirectShow (COM), which no registry serves and
-// which has no runtime here. Only the members that AudioPlayer (007) calls. The audio device is not
+// which has no runtime here. Only the members that AudioPlayer (Dalvidor.Domotica) calls. The audio device is not
 // rebuilt: the filter graph "plays" a file for its length, on a clock, without sound. The length is
 // read from a WAV header; any other file counts as 128 kbit/s (the usual MP3 rate).
 using System;

@@ -1,5 +1,5 @@
 /* Stand-in for the camera vendor's native client library HHNetClient.dll (HHNetInterface.vb in
-   009_Dorrira), and for the one network video server it talks to. There is no network device: the
+   Dorrira), and for the one network video server it talks to. There is no network device: the
    server is at HHNET_DEVICE_IP (default 127.0.0.1), listens on LISTEN_PORT and has
    HHNET_DEVICE_CHANNELS channels (default 1), both read from the environment on every call. The
    search reports that server; a picture channel opened on it returns, for each capture, a

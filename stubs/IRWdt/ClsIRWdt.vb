@@ -1,5 +1,5 @@
 ' Stand-in for ClsIRWdt, the driver of the serial IR / watchdog / I-O board that LanterexIRControl
-' (007) drives; the board and its serial protocol are not in the repo and not rebuilt. Only the
+' (Dalvidor.Domotica) drives; the board and its serial protocol are not in the repo and not rebuilt. Only the
 ' members LanterexIRControl uses: the port, the watchdog, the outputs (their state is kept), IR send
 ' (each code sent is kept), the camera enable flags, and the board's events, which a caller raises
 ' with Ingresso (inputs) and Comando (commands).

@@ -1,4 +1,4 @@
-/* Stand-in for the camera vendor's native SDK KMpeg4.dll (declared in 001_ZalvaRel/src/SDK10000API.vb),
+/* Stand-in for the camera vendor's native SDK KMpeg4.dll (declared in ZalvaRel/SDK10000API.vb),
    with only the calls that ZalvaRelIPCamera makes. There is no camera: an interface that is configured,
    connected and streaming hands its image callback a generated picture FRAME_RATE times a second, as
    24-bit BGR pixels in top-down rows of WIDTH * 3 bytes (len = WIDTH * HEIGHT * 3). The picture is a grid

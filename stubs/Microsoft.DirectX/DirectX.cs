@@ -1,6 +1,6 @@
 // Stand-in for Managed DirectX 1.1 (Microsoft.DirectX, Microsoft.DirectX.Direct3D and Direct3DX),
 // a Windows-only renderer that is not served and not rebuilt here. One assembly with only the
-// members that 015's IxneBex/GraphicsDX helpers call. This file: the math types, which compute
+// members that Dalvidor.SorgenteVideo's IxneBex/GraphicsDX helpers call. This file: the math types, which compute
 // for real (left-handed, row vectors, as Direct3D documents them).
 using System;
 

@@ -1,5 +1,5 @@
 // Stand-in for the camera vendor's managed library Sony.CALLALIO.CommonDef, which is not served:
-// only the types and members that 011, 012, 013 and 014 use. The error codes are the ones the
+// only the types and members that Sony.CALLALIO.CGIWrapper, Sony.CALLALIO.Core, Sony.CALLALIO.StreamLib and Sony use. The error codes are the ones the
 // native stand-ins (stubs/snccore, stubs/sncstrm) return.
 using System;
 using System.Net;
@@ -107,7 +107,7 @@ namespace Sony.CALLALIO.CommonDef
     }
 }
 
-// Namespaces of the vendor's library that 011 imports and uses nothing from; a namespace exists
+// Namespaces of the vendor's library that Sony.CALLALIO.CGIWrapper imports and uses nothing from; a namespace exists
 // only with a type in it.
 namespace Sony.CALLALIO.Communicator { internal static class NamespaceMarker { } }
 namespace Sony.CALLALIO.CGIUtility { internal static class NamespaceMarker { } }

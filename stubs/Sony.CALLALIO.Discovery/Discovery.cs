@@ -1,5 +1,5 @@
 // Stand-in for the camera vendor's managed discovery library Sony.CALLALIO.Discovery, which is not
-// served: the types and the call that 014's SonySearch and SonyProvider use. SyncDiscover sends one
+// served: the types and the call that Sony's SonySearch and SonyProvider use. SyncDiscover sends one
 // UDP probe, the ASCII text "DISCOVER", to the address (host or host:port, port DiscoveryPort when
 // left out) that the environment variable CALLALIO_DISCOVERY_TARGET names: this machine, 127.0.0.1,
 // when it is not set (255.255.255.255 searches the adapter's network). Each camera answers the

@@ -1,5 +1,5 @@
 ' Stand-in for Tao.FFmpeg (the .NET binding of FFmpeg's libavformat, libavcodec and libswscale),
-' which no registry serves. Only the members that 015 calls (FFMPegUtils, PlaybackCTL, Playback,
+' which no registry serves. Only the members that Dalvidor.SorgenteVideo calls (FFMPegUtils, PlaybackCTL, Playback,
 ' MediaFile, MediaFileRTSP, RecodingVideo), over plain code: the input files are the recordings'
 ' AVI files, read through the AviFile stand-in (one video stream of JPEG pictures, a packet a
 ' frame); an address that is no such file (rtsp:// too) cannot be opened. The one decoder is MJPEG,

@@ -1,4 +1,4 @@
-' Stand-in for a ZalvaRel IP camera as the finder (001_ZalvaRel ServerSearchV2) sees it on the network.
+' Stand-in for a ZalvaRel IP camera as the finder (ZalvaRel ServerSearchV2) sees it on the network.
 ' It waits for the search request (ASCII "80503736" and a NUL) on UDP port 6005 of its address and
 ' answers each one with its description: a 268-byte datagram for port 6005 and a 176-byte one for port
 ' 6006, each the tag "ZALVAREL", the record's length (4 bytes, little-endian) and the record (256 bytes;

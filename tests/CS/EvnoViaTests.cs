@@ -9,7 +9,7 @@ using Xunit;
 
 namespace DalvidorTests
 {
-    // The panel client (002) against the stand-in panel of stubs/CentraleEvnoVia. The client
+    // The panel client (EvnoVia) against the stand-in panel of stubs/CentraleEvnoVia. The client
     // binds UDP ports 78 and 79 here, so the panel runs in its own network namespace (netns.sh, root).
     public class EvnoViaTests
     {

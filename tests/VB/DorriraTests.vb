@@ -4,7 +4,7 @@ Imports Dalvidor.SorgenteVideo
 Imports Dorrira
 
 ''' <summary>
-''' Dorrira cameras (009) over the HHNetClient stand-in, whose server is 127.0.0.1:5000 with
+''' Dorrira cameras over the HHNetClient stand-in, whose server is 127.0.0.1:5000 with
 ''' HHNET_DEVICE_CHANNELS channels. The tests of this class run one after the other, so the
 ''' environment they set is theirs.
 ''' </summary>
