@@ -38,6 +38,17 @@ namespace DalvidorTests
             return centrale;
         }
 
+        static void Ferma(ClsEvnoVia client, Process centrale)
+        {
+            client.Dispose();
+            if (centrale != null)
+            {
+                centrale.StandardInput.Close();
+                if (!centrale.WaitForExit(5000)) centrale.Kill();
+            }
+            Esegui("netns.sh down");
+        }
+
         // With no OnTimeout handler a request that times out still returns the client to stand-by,
         // so the next request goes out.
         [Fact]
@@ -64,13 +75,7 @@ namespace DalvidorTests
             }
             finally
             {
-                client.Dispose();
-                if (centrale != null)
-                {
-                    centrale.StandardInput.Close();
-                    if (!centrale.WaitForExit(5000)) centrale.Kill();
-                }
-                Esegui("netns.sh down");
+                Ferma(client, centrale);
             }
         }
 
@@ -136,10 +141,7 @@ namespace DalvidorTests
             }
             finally
             {
-                client.Dispose();
-                centrale.StandardInput.Close();
-                if (!centrale.WaitForExit(5000)) centrale.Kill();
-                Esegui("netns.sh down");
+                Ferma(client, centrale);
             }
         }
     }
