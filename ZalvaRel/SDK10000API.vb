@@ -573,20 +573,20 @@ End Structure
    Public iChannelID As Integer
    Public iInstanceID As Integer
    <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=32)> _
-Public Version As SByte
+Public Version() As SByte
 End Structure
 
 <Serializable()> _
 Public Structure MEDIA_PTZ_PROTOCOL
    Public nSourceType As Integer
    <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=32)> _
-   Public szVender As SByte
+   Public szVender() As SByte
 
    <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=32)> _
-  Public szProtocol As SByte
+  Public szProtocol() As SByte
 
    <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=512)> _
-Public szProtocolFileName As SByte
+Public szProtocolFileName() As SByte
    Public dwAddressID As UInteger
 End Structure
 
@@ -656,7 +656,7 @@ Public Shared Function KSetMultipleMediaConfig(ByVal h As IntPtr, ByRef MediaCon
 End Function
 
 <DllImport("KMpeg4.dll", EntryPoint:="KAddMultipleMedia", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
-Public Shared Function KAddMultipleMedia(ByVal h As IntPtr, ByVal Nth As UInteger, ByRef strFileName As StringBuilder) As Byte
+Public Shared Function KAddMultipleMedia(ByVal h As IntPtr, ByVal Nth As UInteger, ByVal strFileName As StringBuilder) As Byte
 End Function
 
 
@@ -676,7 +676,7 @@ End Sub
 
 
 <DllImport("KMpeg4.dll", EntryPoint:="KGetNthEndTimeFromMultipleMedia")> _
-Public Shared Sub KGetNthEndTimeFromMultipleMedia(ByVal h As IntPtr, ByRef Nth As UInteger, ByRef dwEndTime As UInteger)
+Public Shared Sub KGetNthEndTimeFromMultipleMedia(ByVal h As IntPtr, ByVal Nth As UInteger, ByRef dwEndTime As UInteger)
 End Sub
 
 <DllImport("KMpeg4.dll", EntryPoint:="KGetTotalIFramesOfMultipleMedia")> _
@@ -845,11 +845,11 @@ Public Shared Sub KSetResolutionChangeCallback(ByVal h As IntPtr, ByVal UserPara
 End Sub
 
 <DllImport("KMpeg4.dll", EntryPoint:="KSendCommandToStreamingEngine", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
-Public Shared Function KSendCommandToStreamingEngine(ByVal h As IntPtr, ByRef URLCommand As StringBuilder) As Byte
+Public Shared Function KSendCommandToStreamingEngine(ByVal h As IntPtr, ByVal URLCommand As StringBuilder) As Byte
 End Function
 
 <DllImport("KMpeg4.dll", EntryPoint:="KSendCommandToSE")> _
-Public Shared Function KSendCommandToSE(ByVal h As IntPtr, ByRef URLCommand As String, ByVal dwLen As UInteger, ByRef ResultBuffer As String, ByRef ResultBufferLen As UInteger) As Byte
+Public Shared Function KSendCommandToSE(ByVal h As IntPtr, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef URLCommand As String, ByVal dwLen As UInteger, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef ResultBuffer As String, ByRef ResultBufferLen As UInteger) As Byte
 End Function
 
 
@@ -860,7 +860,7 @@ End Function
 
 ' Overload
 <DllImport("KMpeg4.dll", EntryPoint:="KSetCODECType")> _
-Public Shared Function KSetCODECType(ByVal h As IntPtr, ByRef pBuffer As Byte(), ByRef lBufferLen As Integer) As Byte
+Public Shared Function KSetCODECType(ByVal h As IntPtr, ByVal pBuffer As Byte(), ByRef lBufferLen As Integer) As Byte
 End Function
 
 
@@ -1048,7 +1048,7 @@ Public Shared Sub KStartDecodeMode(ByVal h As IntPtr)
 End Sub
 
 <DllImport("KMpeg4.dll", EntryPoint:="KDecodeFrame")> _
-Public Shared Function KDecodeFrame(ByVal h As IntPtr, ByRef pData As Byte(), ByVal nLen As Integer, ByVal nRawDataType As Integer) As Boolean
+Public Shared Function KDecodeFrame(ByVal h As IntPtr, ByVal pData As Byte(), ByVal nLen As Integer, ByVal nRawDataType As Integer) As Boolean
 End Function
 <DllImport("KMpeg4.dll", EntryPoint:="KStopDecodeMode")> _
 Public Shared Sub KStopDecodeMode(ByVal h As IntPtr)
