@@ -215,16 +215,31 @@ Public Class ServerSearchV2
 
             End If
             h6005.Disconnect()
+            h6005 = Nothing
             h6006.Disconnect()
+            h6006 = Nothing
             ' Records from port 6005 come first in rBuf, then those from port 6006.
             totalnum = n6005 + n6006
             Return n6005 + n6006
         Catch ex As Exception
             ' On an exception the count is 0 and totalnum is left unchanged.
+            CloseConnections()
             Return 0
 
         End Try
     End Function
+    Private Sub CloseConnections()
+        Try
+            If h6005 IsNot Nothing Then h6005.Disconnect()
+        Catch
+        End Try
+        h6005 = Nothing
+        Try
+            If h6006 IsNot Nothing Then h6006.Disconnect()
+        Catch
+        End Try
+        h6006 = Nothing
+    End Sub
     Private Function BuildStruct(ByRef Buff() As Byte, ByVal MyType As Type) As Object
         ' Pinning keeps the array from moving while PtrToStructure copies from its address. Buff
         ' must be at least as long as MyType.
