@@ -232,7 +232,7 @@ Public Class ZalvaRelProvider
 
             Return ret
         Catch ex As Exception
-
+            ShowInLog("ZalvaRelProvider-FoundCameras", ex, "Sistema", "ZalvaRel")
         End Try
         Return Nothing
     End Function
@@ -312,7 +312,7 @@ Public Class MulticastConnection
 
     Public Sub Disconnect()
         If IsConnected() Then
-            m_soMySocket.Shutdown(SocketShutdown.Both)
+            If m_soMySocket.Connected Then m_soMySocket.Shutdown(SocketShutdown.Both)
             m_soMySocket.Close()
         End If
     End Sub
