@@ -306,7 +306,7 @@ Public Class pnlPTZ
                 Dim d As New dg(AddressOf ptzPresetClick)
                 Me.Invoke(d, Nothing)
             Else
-                For Each ctr As Control In elPreset.Controls
+                For Each ctr As Control In New ArrayList(elPreset.Controls)
                     ctr.Dispose()
                 Next
                 elPreset.Controls.Clear()
@@ -432,7 +432,7 @@ Public Class pnlPTZ
     End Sub
     Private Sub ChiudiEl()
         Try
-            For Each ctr As Control In elPreset.Controls
+            For Each ctr As Control In New ArrayList(elPreset.Controls)
                 If TypeOf (ctr) Is pnlPreset Then
                     ' Handlers are detached before Dispose so disposed rows no longer call back
                     ' into this panel.
@@ -687,6 +687,7 @@ Public Class pnlPTZ
             Else
                 ZalvaRelIPCamera.kInvioComando(h, String.Format("{0}{1}", link, "&MOVE=HOME"))
             End If
+            Return True
         Catch ex As Exception
             ShowInLog("pnlPTZ-MoveHome(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "ZalvaRel")
         End Try
@@ -725,7 +726,7 @@ Public Class pnlPTZ
     Public Function PresetSet(ByVal key As String, ByVal nome As String) As Object Implements iPTZ.PresetSet
         Try
             If Not ServerData Is Nothing Then
-                AccDatiHTTP.InvioComando(String.Format("presetset={0}&camid={1}&pnome={2}", key, CameraID, nome), "")
+                AccDatiHTTP.InvioComando(String.Format("presetset={0}&camid={1}&pnome={2}", key, CameraID, Uri.EscapeDataString(If(nome, String.Empty))), "")
             Else
                 Dim isempty As String
                 If String.IsNullOrEmpty(nome) Then
@@ -752,7 +753,7 @@ Public Class pnlPTZ
 
                     ' The preset is stored with the current pan, tilt and zoom speeds of this
                     ' panel.
-                    ZalvaRelIPCamera.kInvioComando(h, String.Format("{0}&PTZ_PRESET_SET={1},{2},0,0,65535,{3},{4},{5},10,{6}", link, key, isempty, SpeedPan, SpeedTilt, SpeedZoom, nome))
+                    ZalvaRelIPCamera.kInvioComando(h, String.Format("{0}&PTZ_PRESET_SET={1},{2},0,0,65535,{3},{4},{5},10,{6}", link, key, isempty, SpeedPan, SpeedTilt, SpeedZoom, Uri.EscapeDataString(If(nome, String.Empty))))
                 End If
             End If
             ' Rebuilds the visible list on both paths, which queries the camera or server again

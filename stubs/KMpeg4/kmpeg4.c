@@ -8,6 +8,7 @@
    with the head's position), PTZ_PRESET_GO=<n>, PTZ_PRESET_GET (one PTZ_PRESET_GET='<as set>' line per
    preset). Every other parameter is answered NAME='VALUE' when accepted, NAME='ERROR' when not. */
 #include <arpa/inet.h>
+#include <ctype.h>
 #include <pthread.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -199,6 +200,17 @@ static int apply(INTERFACE *k, const char *name, const char *value, char *reply,
     return 1;
 }
 
+/* Turns each %XX of a query value back into its byte, in place, as a camera's web server does. */
+static void decode(char *value)
+{
+    char *out = value;
+    unsigned int c;
+    for (; *value != 0; value++, out++)
+        if (value[0] == '%' && isxdigit((unsigned char)value[1]) && isxdigit((unsigned char)value[2]) && sscanf(value + 1, "%2x", &c) == 1) { *out = (char)c; value += 2; }
+        else *out = *value;
+    *out = 0;
+}
+
 /* Runs the parameters after the '?' of a URL command (the whole text when there is none) on the
    interface's camera; the answer goes into result, *resultLen holding its size and then its length. */
 void KSendURLCommand(INTERFACE *k, const char *url, unsigned int len, char *result, unsigned int *resultLen)
@@ -211,7 +223,7 @@ void KSendURLCommand(INTERFACE *k, const char *url, unsigned int len, char *resu
     pthread_mutex_lock(&k->lock);
     for (char *item = strtok_r(query != NULL ? query + 1 : copy, "&", &rest); item != NULL; item = strtok_r(NULL, "&", &rest)) {
         char *value = strchr(item, '=');
-        if (value != NULL) *value++ = 0; else value = "";
+        if (value != NULL) { *value++ = 0; decode(value); } else value = "";
         if (strcmp(item, "USER") == 0 || strcmp(item, "PWD") == 0) continue;
         if (!apply(k, item, value, reply, *resultLen)) {
             size_t used = strlen(reply);

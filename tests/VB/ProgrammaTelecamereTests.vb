@@ -86,6 +86,8 @@ Public Class ProgrammaTelecamereTests
         Dim partenza = centro()
         Testo("?presetset=1&camid=" & id & "&pnome=Cancello")
         Assert.Contains("PTZ_PRESET_GET='1,Cancello'", Testo("?cnd=4&info=presetlist&camid=" & id))
+        Testo("?presetset=2&camid=" & id & "&pnome=" & Uri.EscapeDataString("Porta & uscita"))
+        Assert.Contains("PTZ_PRESET_GET='2,Porta & uscita'", Testo("?cnd=4&info=presetlist&camid=" & id))
         Testo("?moveptz=" & iPTZ.PTZ_MOVE_OPERATION.RIGHT & "&camid=" & id)
         Threading.Thread.Sleep(1000)
         Testo("?moveptz=" & iPTZ.PTZ_MOVE_OPERATION.STOP & "&camid=" & id)
