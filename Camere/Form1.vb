@@ -4,7 +4,10 @@ Public Class Form1
     Private Sub btnLeggiImmagine_Click(sender As Object, e As EventArgs) Handles btnLeggiImmagine.Click
         Try
             ' If anything fails, the previous image stays on screen.
-            PictureBox1.Image = IpCameraInit.IPCamere(Convert.ToInt32(NumericUpDown1.Value)).LeggiImmagine()
+            Dim nuovaImmagine As Image = IpCameraInit.IPCamere(Convert.ToInt32(NumericUpDown1.Value)).LeggiImmagine()
+            Dim vecchiaImmagine As Image = PictureBox1.Image
+            PictureBox1.Image = nuovaImmagine
+            If vecchiaImmagine IsNot Nothing AndAlso vecchiaImmagine IsNot nuovaImmagine Then vecchiaImmagine.Dispose()
         Catch ex As Exception
 
         End Try
