@@ -126,9 +126,9 @@ Partial Public Class HttpCameraListener
 							End If
 						End If
 					End If
-					Exit Sub
+					If cmd <> "usemapday" Then Exit Sub
 				End If
-			Else
+			End If
 				If cmd = "usemapday" Then
 
 					Dim giorno As Integer
@@ -165,7 +165,6 @@ Partial Public Class HttpCameraListener
 						End If
 					End If
 				End If
-			End If
 
 		Catch ex As Exception
 			ShowInLog("HttpCameraListener:GenerateJSscript", ex, "Sistema", "Camere Service")
@@ -1188,6 +1187,7 @@ Partial Public Class HttpCameraListener
 				Catch ex As Exception
 					Connessioni.Remove(nconn)
 				End Try
+				Connessioni.Remove(nconn)
 				Exit Sub
 			End If
 			Dim maxComp As Integer = CStrI(Imposta.Item("MinJpgCompression"))
@@ -1507,6 +1507,7 @@ Partial Public Class HttpCameraListener
 				Catch ex As Exception
 					Connessioni.Remove(nconn)
 				End Try
+				Connessioni.Remove(nconn)
 				Exit Sub
 			End If
 			Dim maxComp As Integer = CStrI(Imposta.Item("MinJpgCompression"))

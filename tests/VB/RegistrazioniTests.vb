@@ -57,6 +57,8 @@ Public Class RegistrazioniTests
         Dim id = riga("RECORDING_ID").ToString
         Dim giorno = "cam=" & Demo & "&recD=" & inizio.ToString("yyyy-MM-dd") & "&width=800"
         Assert.Contains("javascript:H=" & inizio.Hour & ";VerSelVideo();", Testo("js?cmd=usemapday&H=-1&" & giorno))
+        ' the page also sends its session: the map comes all the same
+        Assert.Contains("javascript:H=" & inizio.Hour & ";VerSelVideo();", Testo("js?sID=cal&cmd=usemapday&H=-1&" & giorno))
         Dim ora = Testo("js?cmd=usemapday&H=" & inizio.Hour & "&" & giorno)
         Assert.Contains(id, ora)
         Assert.Contains(inizio.ToString("HH:mm:ss") & " - " & fine.ToString("HH:mm:ss"), ora)
