@@ -179,7 +179,7 @@ Public Class IpCameraInit
 
                         Dim dsTMP As DataSet
                         Try
-                            ' One retry after 1 second. A second failure is swallowed by the
+                            ' One retry after 1 second. A second failure is logged by the
                             ' enclosing Catch, and _ds keeps the earlier data.
                             dsTMP = CamereManager.GetIPCamereFromNVRdb()
                         Catch ex As Exception
@@ -199,7 +199,7 @@ Public Class IpCameraInit
 
 
                 Catch ex As Exception
-
+                    ShowInLog("IpCameraInit:GetCamereIP: " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Camere Service")
                 Finally
 
                 End Try
@@ -608,6 +608,7 @@ Public Class IpCameraInit
         ' DisposeS works on Shared lists, so disposing any instance tears down the cameras of
         ' every instance.
         If Me.disposedValue = False Then
+            RemoveHandler CamereManager.CamChange, AddressOf CamChangeLoc
             DisposeS()
         End If
         Me.disposedValue = True
