@@ -44,7 +44,7 @@ Public Class clsImageCache
 
 
         Catch ex As Exception
-
+            Call ShowInLog("HttpCameraListener:clsImageCache:immMap2Str", ex, "Sistema", "Camere Service")
         End Try
         Return result
     End Function
@@ -111,8 +111,8 @@ Public Class clsImageCache
                 If imm IsNot Nothing Then
                     imm.Dispose()
                 End If
-                If Sessioni IsNot Nothing Then
-                    ' The entry is removed under immID, the key it was stored with.
+                If Sessioni IsNot Nothing AndAlso Sessioni(immID) Is Me Then
+                    ' The entry under immID is removed only while it still refers to this object.
                     Sessioni.Remove(immID)
                 End If
             Catch ex As Exception
