@@ -44,6 +44,8 @@ Public Class clsSessione
             Me.SessionID = sessionID
             Me.Sessioni = sessioni
             If sessioni IsNot Nothing Then
+                Dim vecchia As clsSessione = TryCast(sessioni(sessionID), clsSessione)
+                If vecchia IsNot Nothing AndAlso vecchia IsNot Me Then vecchia.Dispose()
                 sessioni(sessionID) = Me
             End If
             ' The timer fires once only, so the session ends unless RestartTimer is called before
@@ -284,7 +286,7 @@ Public Class clsSessione
                 close.Enabled = False
                 close.Dispose()
                 Call ChiudiPlayback()
-                If Sessioni IsNot Nothing Then
+                If Sessioni IsNot Nothing AndAlso Sessioni(SessionID) Is Me Then
                     ' Removing the entry ends the session for anyone looking it up by ID.
                     Sessioni.Remove(SessionID)
                 End If
