@@ -121,6 +121,8 @@ Public Class CrossBar
             ' Set first so frames arriving during shutdown are ignored. WaitForStop blocks
             ' until the device thread ends.
             inStop = True
+            tmrRefreshPB.Stop()
+            tmrRefreshPB.Dispose()
             RaiseEvent StopChannels(Me)
             If (Not videoSource1 Is Nothing) AndAlso videoSource1.IsRunning Then
                 videoSource1.SignalToStop()
