@@ -9,7 +9,7 @@ Public Class ClientTerminal
 
     Public Function Connect(ByVal serverName As String, ByVal port As Integer, ByVal tipo As Type, Optional ByVal RemotingChannelName As String = "TCP-Recordia") As Object
         Dim serverFormatterSink As New Channels.BinaryServerFormatterSinkProvider()
-        serverFormatterSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full
+        serverFormatterSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
         Dim clientFormatterSink As New Channels.BinaryClientFormatterSinkProvider()
         Dim props As Collections.Hashtable
         props = New Collections.Hashtable()
