@@ -254,6 +254,7 @@ Public Class AudioManager
     Public Function [Stop]() As Boolean
         Try
             ap.Stop()
+            Return True
         Catch ex As Exception
             DB.Globali.ShowInLog("AudioManager-[Stop]()", ex, "Sistema", "Domotica")
         End Try
