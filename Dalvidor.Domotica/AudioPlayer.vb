@@ -102,8 +102,7 @@ Public Class AudioPlayer
             'continue
         ElseIf Not String.IsNullOrEmpty(faudio) Then
             clipFile = faudio
-            Me.PlayClip()
-            Return True
+            Return Me.PlayClip()
         End If
 
         If mediaCtrl Is Nothing Then
@@ -119,14 +118,16 @@ Public Class AudioPlayer
                 CurrentPosition = pcur
                 tmr.Start()
                 _playState = PlayState.Running
+                Return True
             End If
         ElseIf _playState = PlayState.Running Then
             If mediaCtrl.Pause() = 0 Then
                 _playState = PlayState.Paused
+                Return True
             End If
         End If
 
-        Return Nothing
+        Return False
     End Function
 
     Private Function PlayClip() As Boolean
@@ -189,6 +190,7 @@ Public Class AudioPlayer
         Dim dsLong As New DsLong(0)
         hr = mediaSeek.SetPositions(dsLong, AMSeekingSeekingFlags.AbsolutePositioning, Nothing, AMSeekingSeekingFlags.NoPositioning)
         hr = mediaCtrl.Pause()
+        Return hr >= 0
     End Function
 
     Private Function InitPlayerWindow() As Boolean
@@ -410,7 +412,7 @@ Public Class AudioPlayer
 
             ' Set the new value
 
-            basicAudio.put_Volume(dsValue)
+            If Not (basicAudio Is Nothing) Then basicAudio.put_Volume(dsValue)
         End Set
     End Property
     Public Sub Mute()
