@@ -183,13 +183,15 @@ Public Class Domotica
                         ' Telecomando(113, 3) below overwrites last with 3, so the previous
                         ' selection is read first and written back afterwards. Example: last is 5,
                         ' the call sets it to 3, the thread receives 5 and last is restored to 5.
-                        Dim ncall As Integer = last
+                        SyncLock lastLock
+                            Dim ncall As Integer = last
 
-                        Call Telecomando(117, 16)
-                        Call Telecomando(113, 3)
+                            Call Telecomando(117, 16)
+                            Call Telecomando(113, 3)
 
-                        thriccommuta.Start(ncall)
-                        last = ncall
+                            thriccommuta.Start(ncall)
+                            last = ncall
+                        End SyncLock
 
                     End If
 
@@ -204,6 +206,7 @@ Public Class Domotica
     ''' Last 113 command in the range 3 to 6, restored after the monitor sequence.
     ''' </summary>
     Dim last As Integer = 4
+    Private lastLock As New Object
     Private Sub Ricommuta(ByVal last As Integer)
         Try
             ' Waits 25 s, sends the saved 113 command, then 4 s later sends 117 command 15. The
@@ -316,7 +319,9 @@ Public Class Domotica
             ' Remembers the last 113 command between 3 and 6 so Ricommuta can send it again after
             ' the monitor sequence.
             If tipo = 113 AndAlso comando > 2 AndAlso comando < 7 Then
-                last = comando
+                SyncLock lastLock
+                    last = comando
+                End SyncLock
             End If
 
             ' A command missing from a device table reads as Nothing and nothing is sent. An
@@ -435,32 +440,39 @@ Public Class Domotica
                 Dim durata As Integer = obj(1)
                 Dim asso As Integer = obj(2)
 
-                If semafori(impulso) Is Nothing Then
-                    semafori(impulso) = New UscitaUtil
-                End If
+                SyncLock semafori.SyncRoot
+                    If semafori(impulso) Is Nothing Then
+                        semafori(impulso) = New UscitaUtil
+                    End If
+                End SyncLock
 
                 Dim wt As Integer = 1000
                 If durata > 0 Then
                     wt = 10
                 End If
 
-                ' The output's event is tried for only 10 ms. When another job holds it, a -1 or
-                ' -2 request is dropped. A timed request instead cancels the running pulse, so a
-                ' second press during a pulse ends it early.
-                If CType(semafori(impulso), UscitaUtil).Semaforo.WaitOne(10) Then
+                ' The output's event is tried for wt ms: 10 ms for a timed request, 1000 ms
+                ' otherwise. When another job still holds it, a -1 or -2 request is dropped. A
+                ' timed request instead cancels the running pulse, so a second press during a
+                ' pulse ends it early.
+                If CType(semafori(impulso), UscitaUtil).Semaforo.WaitOne(wt) Then
 
                     ' Interlock: when the partner output of the same group has a job running, its
                     ' flag is cleared so its loop stops and switches it off. ritardo (1500 ms)
                     ' then passes before this output moves, giving the partner time to go off
                     ' first.
                     If asso > 0 AndAlso semafori(asso) IsNot Nothing AndAlso CType(semafori(asso), UscitaUtil).LastCom <> Guid.Empty Then
-                        thUsciteCom(CType(semafori(asso), UscitaUtil).LastCom) = False
+                        SyncLock thUsciteCom.SyncRoot
+                            thUsciteCom(CType(semafori(asso), UscitaUtil).LastCom) = False
+                        End SyncLock
                         System.Threading.Thread.Sleep(ritardo)
                     End If
 
                     Dim com As Guid = Guid.NewGuid
 
-                    thUsciteCom(com) = True
+                    SyncLock thUsciteCom.SyncRoot
+                        thUsciteCom(com) = True
+                    End SyncLock
 
                     CType(semafori(impulso), UscitaUtil).LastCom = com
 
@@ -507,7 +519,9 @@ Public Class Domotica
                     ' Clears the running marker and releases the output for the next job; this
                     ' must stay after the switching.
                     CType(semafori(impulso), UscitaUtil).LastCom = Guid.Empty
-                    thUsciteCom.Remove(com)
+                    SyncLock thUsciteCom.SyncRoot
+                        thUsciteCom.Remove(com)
+                    End SyncLock
 
                     CType(semafori(impulso), UscitaUtil).Semaforo.Set()
 
@@ -515,7 +529,9 @@ Public Class Domotica
 
                     ' Only timed requests cancel the job in progress.
                     If semafori(impulso) IsNot Nothing AndAlso CType(semafori(impulso), UscitaUtil).LastCom <> Guid.Empty Then
-                        thUsciteCom(CType(semafori(impulso), UscitaUtil).LastCom) = False
+                        SyncLock thUsciteCom.SyncRoot
+                            thUsciteCom(CType(semafori(impulso), UscitaUtil).LastCom) = False
+                        End SyncLock
                     End If
 
                 End If
