@@ -61,12 +61,14 @@ Public Class LanterexIRControl
             ' at 1 skips it.
             If Not Imposta.isDebug OrElse CStrI(Imposta.Item("DisableWD")) <> 1 Then
                 lanterexIR.TimeoutWDT = 119
+                If WatchdogTMR IsNot Nothing Then WatchdogTMR.Dispose()
                 WatchdogTMR = New System.Timers.Timer(10000)
                 WatchdogTMR.AutoReset = True
                 WatchdogTMR.Start()
                 ShowInLog("Watchdog", String.Format("Avvio Watchdog Hardware in corso... (porta {0})", aIR.PortWDT), "Sistema", "Recordia", False)
             End If
         Catch ex As Exception
+            If aIR Is lanterexIR Then aIR = Nothing
             lanterexIR = Nothing
             ShowInLog("NVR-LanterexIRControl-Avvia(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
         End Try
@@ -83,6 +85,7 @@ Public Class LanterexIRControl
                         ' apart.
                         Thread.Sleep(100)
                     Catch ex As Exception
+                        ShowInLog("NVR-LanterexIRControl-sendEnableTelecamere(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
                     End Try
                     ' Released outside the inner Try, so a failing command still frees the lock.
                     sem.Set()
@@ -107,6 +110,7 @@ Public Class LanterexIRControl
                         aIR.ON_OutputWDT(outN)
                         Thread.Sleep(100)
                     Catch ex As Exception
+                        ShowInLog("NVR-LanterexIRControl-ON_OutputWDT(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
                     End Try
                     sem.Set()
                 End If
@@ -126,6 +130,7 @@ Public Class LanterexIRControl
                         aIR.OFF_OutputWDT(outN)
                         Thread.Sleep(100)
                     Catch ex As Exception
+                        ShowInLog("NVR-LanterexIRControl-OFF_OutputWDT(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
                     End Try
                     sem.Set()
                 End If
@@ -148,13 +153,17 @@ Public Class LanterexIRControl
                 If sem.WaitOne(1000) Then
                     Try
                         aIR.EnableWDT()
+                        WatchDogHinErr = False
                         Thread.Sleep(100)
                     Catch ex As Exception
+                        If Not WatchDogHinErr Then
+                            ShowInLog("NVR-LanterexIRControl-WatchdogTMR_Elapsed(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
+                        End If
+                        WatchDogHinErr = True
                     End Try
                     sem.Set()
                 End If
             End If
-            WatchDogHinErr = False
         Catch ex As Exception
             ' Only the first of a run of failing ticks is logged. A later tick that succeeds
             ' re-arms the log.
@@ -224,6 +233,7 @@ Public Class LanterexIRControl
                         aIR.SendCodeIRTX(irtxType, irtxData, cLen, blen, ingr)
                         Thread.Sleep(100)
                     Catch ex As Exception
+                        ShowInLog("NVR-LanterexIRControl-SendCodeIRTX(): " & Lingua.Item("m5", "Si è verificato un errore"), ex, "Sistema", "Recordia")
                     End Try
                     sem.Set()
                 End If
@@ -252,10 +262,11 @@ Public Class LanterexIRControl
 
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
-        If Not Me.disposedValue Then
+        If Not Me.disposedValue OrElse lanterexIR IsNot Nothing Then
             ' The shared flag is set before closing. From then on, timer ticks stop refreshing the
             ' watchdog for every instance, until Avvia clears it again.
             disposedValue = True
+            If WatchdogTMR IsNot Nothing Then WatchdogTMR.Dispose()
             Thread.Sleep(100)
 
             Chiudi()
