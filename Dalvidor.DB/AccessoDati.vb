@@ -113,6 +113,7 @@ Public Class AccessoDati
                     Catch
                     End Try
                 Finally
+                    DatiCmd.Parameters.Clear()
                 End Try
                 If DatiDs.Tables.Count = 0 Then
                     DatiDs.Tables.Add(New DataTable(TableName))
@@ -154,6 +155,8 @@ Public Class AccessoDati
                     i = DatiCmd.ExecuteNonQuery > 0
                 Catch ex As Exception
                     i = False
+                Finally
+                    DatiCmd.Parameters.Clear()
                 End Try
                 DatiConn.Close()
             End Using
@@ -212,6 +215,7 @@ Public Class AccessoDati
                 Catch ex As Exception
                     i = ex
                 Finally
+                    DatiCmd.Parameters.Clear()
                     DatiConn.Close()
                 End Try
             End Using
@@ -272,6 +276,8 @@ Public Class AccessoDati
                     Return True
                 Catch ex As Exception
                     Return False
+                Finally
+                    DatiCmd.Parameters.Clear()
                 End Try
             End Using
         End Function
