@@ -63,7 +63,7 @@ Public Class AccessoDatiLoc
                 Dim DatiDa As New SQLiteDataAdapter(DatiCmd)
                 Try
                     If WithSchema Then
-                        DatiDa.FillSchema(DatiDs, SchemaType.Source)
+                        DatiDa.FillSchema(DatiDs, SchemaType.Source, TableName)
                     End If
                     DatiDa.Fill(DatiDs, TableName)
                 Catch ex As Exception
