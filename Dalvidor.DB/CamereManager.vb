@@ -31,6 +31,12 @@ Public Class CamereManager
         ' An empty log still yields one row holding the current year, so callers always have a
         ' year to show. The column is created first if the table came back without a schema.
         If ds Is Nothing OrElse ds.Tables.Count = 0 OrElse ds.Tables(0).Rows.Count = 0 Then
+            If ds Is Nothing Then
+                ds = New DataSet
+            End If
+            If ds.Tables.Count = 0 Then
+                ds.Tables.Add("LOG_RECORDING")
+            End If
             If ds.Tables(0).Columns.Count = 0 Then
                 With ds.Tables(0)
                     .Columns.Add("STARTRECYEAR", GetType(Integer), String.Empty)
