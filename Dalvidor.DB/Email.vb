@@ -11,6 +11,7 @@ Imports System.Timers
 ''' </summary>
 Public Class Email
     Public Shared rw As DataRow
+    Private Shared ReadOnly rwLock As New Object
 
     Public Shared WithEvents t As New System.Timers.Timer(60000)
 
@@ -39,20 +40,22 @@ Public Class Email
     ''' outside the Try, so the cache is emptied even if disposal throws. The next Init reloads it.
     ''' </summary>
     Public Shared Sub Reset()
-        Try
-            If Not rw Is Nothing Then
-                If Not rw.Table Is Nothing Then
-                    If rw.Table.DataSet Is Nothing Then
-                        rw.Table.Dispose()
-                    Else
-                        rw.Table.DataSet.Dispose()
+        SyncLock rwLock
+            Try
+                If Not rw Is Nothing Then
+                    If Not rw.Table Is Nothing Then
+                        If rw.Table.DataSet Is Nothing Then
+                            rw.Table.Dispose()
+                        Else
+                            rw.Table.DataSet.Dispose()
+                        End If
                     End If
                 End If
-            End If
-        Catch ex As Exception
+            Catch ex As Exception
 
-        End Try
-        rw = Nothing
+            End Try
+            rw = Nothing
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -68,7 +71,11 @@ Public Class Email
 
     Public Shared Function IsRequireAttach() As Boolean
         Try
-            Init()
+            Dim rw As DataRow
+            SyncLock rwLock
+                Init()
+                rw = Email.rw
+            End SyncLock
             If Not rw Is Nothing Then
                 ' With OpzEventi = 20 (16+4), this returns True and AllarmeArea is also enabled.
                 ' This check ignores Abilitato.
@@ -86,7 +93,11 @@ Public Class Email
 
     Public Shared Function IsEmailEnabled() As Boolean
         Try
-            Init()
+            Dim rw As DataRow
+            SyncLock rwLock
+                Init()
+                rw = Email.rw
+            End SyncLock
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     If Not String.IsNullOrEmpty(CNullS(rw("SMTP_Addr"))) Then
@@ -102,7 +113,11 @@ Public Class Email
 
     Public Shared Function IsEventEnabled(ByVal tipo As EventType) As Boolean
         Try
-            Init()
+            Dim rw As DataRow
+            SyncLock rwLock
+                Init()
+                rw = Email.rw
+            End SyncLock
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     ' A combined tipo passes only if every one of its bits is set. NonSpecificato
@@ -139,7 +154,7 @@ Public Class Email
                     destinatario = CStr(obj(4))
                 End If
                 If Imposta.isDebug Then testo &= Environment.NewLine & Environment.NewLine & "Modalità Debug abilitata."
-                SpedisciEmail(oggetto, testo, tipo, attachs, destinatario)
+                Return SpedisciEmail(oggetto, testo, tipo, attachs, destinatario)
             End If
         Catch ex As Exception
             ShowInLog("Email-SpedisciEmail(ByVal obj As Object)", ex, "Sistema", "Dalvidor.DB")
@@ -148,7 +163,11 @@ Public Class Email
 
     Public Shared Function SpedisciEmail(ByVal oggetto As String, ByVal testo As String, ByVal tipo As EventType, Optional ByVal attachs As ArrayList = Nothing, Optional ByVal destinatario As String = Nothing) As Boolean
         Try
-            Init()
+            Dim rw As DataRow
+            SyncLock rwLock
+                Init()
+                rw = Email.rw
+            End SyncLock
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     If (CNullI(rw("OpzEventi")) And tipo) = tipo Then
@@ -218,6 +237,8 @@ Public Class Email
                                 For Each att As Attachment In message.Attachments
                                     att.Dispose()
                                 Next
+                                message.Dispose()
+                                smtp.Dispose()
 
 
                             End If
