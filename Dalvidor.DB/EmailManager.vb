@@ -90,7 +90,7 @@ Public Class EmailManager
             ' Only a Boolean True sends the remote reset. A missing key, False or any non-Boolean
             ' value resets Email locally. AndAlso skips the comparison unless the value is a
             ' Boolean.
-            If TypeOf dati("SendServer") Is Boolean AndAlso dati("SendServer") = True Then
+            If Not dati Is Nothing AndAlso TypeOf dati("SendServer") Is Boolean AndAlso dati("SendServer") = True Then
                 Globali.AccDatiHTTP.InvioComando("resetEmail=1", "")
             Else
                 Email.Reset()
