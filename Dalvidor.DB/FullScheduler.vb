@@ -102,13 +102,13 @@ Public Class FullScheduler 'sceglie tra tutti membri considerando il giorno dell
                 Dim Now1 As DateTime = Now
 
                 'garantiamo (teoricamente) a questo evento di non essere chiamato mai 2 volte nel medesimo minuto
-                Dim now2 As New Date(Now.Year, Now.Month, Now.Day, Now.Hour, Now.Minute, 0)
+                Dim now2 As New Date(Now1.Year, Now1.Month, Now1.Day, Now1.Hour, Now1.Minute, 0)
                 ' The timer can tick more than once in the same minute. This stops the match
                 ' from firing twice in that minute.
                 If now2 = oldRaised Then Return
 
                 'ricaviamo la data e ora in cui l evento va sollevato
-                Dim ss As New Date(Now.Year, Now.Month, Now.Day, ora.Hour, ora.Minute, 0)
+                Dim ss As New Date(Now1.Year, Now1.Month, Now1.Day, ora.Hour, ora.Minute, 0)
 
                 'se adesso e' la data e ora in cui va sollevato L evento
                 If now2 = ss Then
