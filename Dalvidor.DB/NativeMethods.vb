@@ -49,8 +49,8 @@ Public NotInheritable Class NativeMethods
     ''' </remarks>
     <DllImport("user32.dll", SetLastError:=True)> _
     Public Shared Function SetSysColors(ByVal cElements As Integer, _
-                                        ByRef lpaElements As Integer(), _
-                                        ByRef lpaRgbValues As Integer()) As Boolean
+                                        ByVal lpaElements As Integer(), _
+                                        ByVal lpaRgbValues As Integer()) As Boolean
     End Function
 
     ''' <summary>
@@ -121,6 +121,8 @@ Public NotInheritable Class NativeMethods
 #Region "Private API Declaration"
 
     Private Declare Function GetCurrentProcess Lib "kernel32" () As IntPtr
+
+    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
 
     Private Declare Function OpenProcessToken Lib "advapi32.dll" (ByVal ProcessHandle As IntPtr, _
                                                                  ByVal DesiredAccess As Integer, _
@@ -200,6 +202,7 @@ Public NotInheritable Class NativeMethods
             ' the buffer length.
             AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Marshal.SizeOf(MyTokPriv), _
                 MyTokPriv, lBufferNeeded)
+            CloseHandle(hdlTokenHandle)
             ' EWX_FORCE ends other applications without waiting for them, so their unsaved work is
             ' lost.
             ExitWindowsEx(EWX_REBOOT Or EWX_FORCE, &HFFFF)
@@ -228,6 +231,7 @@ Public NotInheritable Class NativeMethods
             tkp.Attributes = &H2
             AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Marshal.SizeOf(MyTokPriv), _
                 MyTokPriv, lBufferNeeded)
+            CloseHandle(hdlTokenHandle)
             ExitWindowsEx(EWX_SHUTDOWN Or EWX_FORCE, &HFFFF)
         Else
             ExitWindowsEx(EWX_SHUTDOWN Or EWX_FORCE, &HFFFF)
