@@ -47,6 +47,10 @@ Public Class Scheduler
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then
+                sysTimer.Stop()
+                sysTimer.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
