@@ -70,7 +70,7 @@ Public Class StatoSysManager
     ''' Update di una registrazione
     ''' </summary>
     Public Shared Sub Update(ByVal dati As Hashtable)
-        ' Every exception is swallowed, so no failure reaches the caller.
+        ' Every exception is passed on to the caller.
         Try
             Dim ADL As New AccessoDati
             Dim Tablename As String = "StatoSistema"
@@ -98,7 +98,7 @@ Public Class StatoSysManager
             sql = String.Format("UPDATE {0} SET {1} WHERE {2}=@{2}", Tablename, listacampi, "StatoID")
             ADL.ExecuteNonQuery(sql, pars)
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
