@@ -43,7 +43,7 @@ Public Class ZoneCamManager
                     valori &= String.Format("@{0},", key)
                 End If
 
-                param(index) = New SqlParameter(String.Format("@{0}", key), dati(key))
+                param(index) = New SqlParameter(String.Format("@{0}", key), If(dati(key), DBNull.Value))
 
                 index += 1
             Next
