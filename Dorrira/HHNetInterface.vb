@@ -73,7 +73,7 @@ Public Class HHNetInterface
     '登陆NVS
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_LogonServer(ByVal pServerIP As System.Text.StringBuilder, ByVal wServerPort As UInt16, _
                                         ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, _
-                                        ByVal dwClientID As UInt32, ByRef hLogonServer As IntPtr, ByRef hNotifyWindow As IntPtr) As HHERR_CODE
+                                        ByVal dwClientID As UInt32, ByRef hLogonServer As IntPtr, ByVal hNotifyWindow As IntPtr) As HHERR_CODE
     End Function
 
     '登出NVS
@@ -91,7 +91,7 @@ Public Class HHNetInterface
     '参数配置函数
     '获得设备配置值
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_GetServerConfig(ByVal hServer As IntPtr, ByVal nConfigCommand As Integer, _
-                                        ByRef pConfigBuf As IntPtr, ByRef nConfigBufSize As UInteger, ByRef pAppend As UInteger) As HHERR_CODE
+                                        ByVal pConfigBuf As IntPtr, ByRef nConfigBufSize As UInteger, ByRef pAppend As UInteger) As HHERR_CODE
     End Function
     ''' <summary>
     ''' One export, three overloads told apart by the type of pConfigBuf: IntPtr, NET_CONFIG or
@@ -135,7 +135,7 @@ Public Class HHNetInterface
     ''' </summary>
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_OpenChannel(ByVal pServerIP As System.Text.StringBuilder, ByVal wServerPort As UInt16, _
                                         ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, _
-                                        ByRef pOpenInfo As HHOPEN_CHANNEL_INFO_EX, ByRef hOpenChannel As IntPtr, ByRef hNotifyWindow As IntPtr) As HHERR_CODE
+                                        ByRef pOpenInfo As HHOPEN_CHANNEL_INFO_EX, ByRef hOpenChannel As IntPtr, ByVal hNotifyWindow As IntPtr) As HHERR_CODE
     End Function
     '关闭预览通道
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_CloseChannel(ByVal hOpenChannel As IntPtr) As HHERR_CODE
@@ -158,7 +158,7 @@ Public Class HHNetInterface
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_TalkReadInfo(ByVal hTalk As IntPtr, ByRef talkInfo As HH_TALK_INFO) As HHERR_CODE
     End Function
     '发送语音
-    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_TalkSend(ByVal hTalk As IntPtr, ByRef pTalkData As IntPtr, ByVal nDataLen As UInt32) As HHERR_CODE
+    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_TalkSend(ByVal hTalk As IntPtr, ByVal pTalkData As IntPtr, ByVal nDataLen As UInt32) As HHERR_CODE
     End Function
     '语音广播相关函数
     '启动广播
@@ -183,7 +183,7 @@ Public Class HHNetInterface
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_BroadcastAllClientInfo(ByVal pInfoBuf As IntPtr, ByRef dwInfoBufSize As UInt32) As HHERR_CODE
     End Function
     '发送语音
-    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_BroadcastSend(ByVal pTalkData As Byte, ByVal nDataLen As UInt32, Optional ByVal audoEncType As HHAVDefine.ENCODE_VIDEO_TYPE = HHAVDefine.ENCODE_VIDEO_TYPE.EV_TYPE_NONE) As HHERR_CODE
+    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_BroadcastSend(ByRef pTalkData As Byte, ByVal nDataLen As UInt32, Optional ByVal audoEncType As HHAVDefine.ENCODE_VIDEO_TYPE = HHAVDefine.ENCODE_VIDEO_TYPE.EV_TYPE_NONE) As HHERR_CODE
     End Function
     '监控电视墙函数
     '电视墙
@@ -199,7 +199,7 @@ Public Class HHNetInterface
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ViewPushReadInfo(ByVal hViewPush As IntPtr, ByRef viewPushInfo As HH_VIEWPUSH_INFO) As HHERR_CODE
     End Function
     '发送监控电视墙数据包
-    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ViewPushSend(ByVal hViewPush As IntPtr, ByVal pViewPushData As Byte, ByVal nDataLen As UInt32, ByVal encodeVideoType As HHAVDefine.ENCODE_VIDEO_TYPE) As HHERR_CODE
+    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ViewPushSend(ByVal hViewPush As IntPtr, ByRef pViewPushData As Byte, ByVal nDataLen As UInt32, ByVal encodeVideoType As HHAVDefine.ENCODE_VIDEO_TYPE) As HHERR_CODE
     End Function
     '设置监控屏幕数
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ViewPushScreenMode(ByVal hViewPush As IntPtr, ByVal nScreenCount As UInt32, ByVal nScreenIndex As UInt32) As HHERR_CODE
@@ -247,7 +247,7 @@ Public Class HHNetInterface
     End Function
 
     '打开通道
-    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_CS_OpenChannel(ByVal dwDeviceID As UInt32, ByVal pOpenInfo As HHOPEN_CHANNEL_INFO, ByRef hPreview As IntPtr) As HHERR_CODE
+    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_CS_OpenChannel(ByVal dwDeviceID As UInt32, ByRef pOpenInfo As HHOPEN_CHANNEL_INFO, ByRef hPreview As IntPtr) As HHERR_CODE
     End Function
 
     '语音对讲
@@ -277,14 +277,14 @@ Public Class HHNetInterface
     '文件函数
     '打开文件
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_OpenFile(ByVal pServerIP As System.Text.StringBuilder, ByVal wServerPort As UInt16, _
-                                    ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, ByVal pOpenInfo As HHOPEN_FILE_INFO, ByRef hFile As IntPtr) As HHERR_CODE
+                                    ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, ByRef pOpenInfo As HHOPEN_FILE_INFO, ByRef hFile As IntPtr) As HHERR_CODE
     End Function
 
     '关闭文件
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_CloseFile(ByVal hFile As IntPtr) As HHERR_CODE
     End Function
     '读文件
-    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ReadFile(ByVal hFile As IntPtr, ByVal size As UInt32, ByVal count As UInt32, ByRef buffer As IntPtr, _
+    <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_ReadFile(ByVal hFile As IntPtr, ByVal size As UInt32, ByVal count As UInt32, ByVal buffer As IntPtr, _
                                         ByRef nRealReadLen As UInt32) As HHERR_CODE
     End Function
     '写文件
@@ -345,7 +345,7 @@ Public Class HHNetInterface
     End Function
     '打开文件2
     <DllImport("HHNetClient.dll", CharSet:=CharSet.Ansi)> Public Shared Function HHNET_OpenFileEx(ByVal pServerIP As System.Text.StringBuilder, ByVal wServerPort As UInt16, _
-                                    ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, ByVal pOpenInfo As HHOPEN_FILE_INFO_EX, ByRef hFile As IntPtr) As HHERR_CODE
+                                    ByVal pDeviceName As System.Text.StringBuilder, ByVal pUserName As System.Text.StringBuilder, ByVal pUserPassword As System.Text.StringBuilder, ByRef pOpenInfo As HHOPEN_FILE_INFO_EX, ByRef hFile As IntPtr) As HHERR_CODE
     End Function
 
     '定位文件指针

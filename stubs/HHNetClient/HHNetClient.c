@@ -100,7 +100,7 @@ int HHNET_SearchAllServer(unsigned int nTimeWait, CallbackServerFind fncCallback
 }
 
 int HHNET_LogonServer(const char *pServerIP, unsigned short wServerPort, const char *pDeviceName, const char *pUserName,
-    const char *pUserPassword, unsigned int dwClientID, void **hLogonServer, void **hNotifyWindow)
+    const char *pUserPassword, unsigned int dwClientID, void **hLogonServer, void *hNotifyWindow)
 {
     SLOT *s;
     if (!started) return HHERR_FAILURE;
