@@ -106,7 +106,7 @@ Public Class DorriraProvider
     End Function
 
     ''' <summary>
-    ''' Runs a new search on every call, blocking for about nine seconds; any exception is swallowed
+    ''' Runs a new search on every call, blocking for about nine seconds; any exception is logged
     ''' and Nothing is returned, so callers must handle Nothing as well as an empty list.
     ''' </summary>
     Public Function FoundCameras() As ArrayList Implements Dalvidor.SorgenteVideo.IVideoProvider.FoundCameras
@@ -114,7 +114,8 @@ Public Class DorriraProvider
             Dim s As New DorriraSearch()
             Dim l As ArrayList = s.Trova()
             Return l
-        Catch
+        Catch ex As Exception
+            Dalvidor.DB.Globali.ShowInLog("DorriraProvider-FoundCameras", ex, "Sistema", "Dorrira")
         End Try
         Return Nothing
     End Function

@@ -129,8 +129,8 @@ Public Class SonyProvider
                 End If
             Next
             Return al
-        Catch
-
+        Catch ex As Exception
+            Globali.ShowInLog("SonyProvider-FoundCameras", ex, "Sistema", "Sony")
         End Try
         ' Reached only when discovery or reading a profile throws; with no cameras the list is
         ' empty instead.
