@@ -121,11 +121,14 @@ namespace Microsoft.DirectX.Direct3D
         public void UnlockBox(int level) { }
     }
 
-    public class Surface
+    public class Surface : IDisposable
     {
         internal readonly BaseTexture Texture;
         internal readonly int Level;
         internal Surface(BaseTexture texture, int level) { Texture = texture; Level = level; }
+
+        /// <summary>The pixels belong to the texture, so there is nothing of its own to release.</summary>
+        public void Dispose() { }
     }
 
     public struct Viewport

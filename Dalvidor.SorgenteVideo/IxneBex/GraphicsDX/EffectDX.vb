@@ -230,6 +230,7 @@ Public Class RenderToTexture
     ''' Call before the device is reset, then call Restore once it has been reset.
     ''' </summary>
     Public Sub Reset()
+        surface.Dispose()
         m_renderToSurf.Dispose()
         m_target.Dispose()
     End Sub
