@@ -114,8 +114,8 @@ Namespace IxneBex.GraphicsDX
 
         'ho bisogno che i punti vengano allargati
         Public Shared Function CheckPointSpriteSupport() As Boolean
-            ' Returns True whenever the caps report any positive maximum point size.
-            Return Manager.GetDeviceCaps(0, DeviceType.Hardware).MaxPointSize > 0
+            ' Returns True only when the caps report a maximum point size above 1.0.
+            Return Manager.GetDeviceCaps(0, DeviceType.Hardware).MaxPointSize > 1.0F
         End Function
 
         'Funzione utile per determinare se una scheda video supporta il calcolo di certe aree di programmazione shader delle versioni piu recenti
