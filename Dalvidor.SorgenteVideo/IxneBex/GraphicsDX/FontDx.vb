@@ -15,12 +15,16 @@ Namespace IxneBex.GraphicsDX
         Public Sub New(ByVal dev As DeviceDX)
             ' The size is in points; the System.Drawing.Font is used only to describe the Direct3D
             ' font.
-            m_myFont = New Direct3D.Font(dev.device, New System.Drawing.Font("arial", 12))
+            Using gdiFont As New System.Drawing.Font("arial", 12)
+                m_myFont = New Direct3D.Font(dev.device, gdiFont)
+            End Using
         End Sub
 
         'COstruisce un font partendo dal nome e dalla sua dimensione
         Public Sub New(ByVal dev As DeviceDX, ByVal fontName As String, ByVal fontSize As Integer)
-            m_myFont = New Direct3D.Font(dev.device, New System.Drawing.Font(fontName, fontSize))
+            Using gdiFont As New System.Drawing.Font(fontName, fontSize)
+                m_myFont = New Direct3D.Font(dev.device, gdiFont)
+            End Using
         End Sub
 
         'Costruisce un font partendo da un font Font esistente
