@@ -67,6 +67,7 @@ namespace Microsoft.DirectX.Direct3D
     {
         internal readonly byte[][] Pixels;
         private readonly Dictionary<int, Array> locked = new Dictionary<int, Array>();
+        private readonly Dictionary<int, Rectangle> regions = new Dictionary<int, Rectangle>();
 
         public Texture(Device device, int width, int height, int numLevels, Usage usage, Format format, Pool pool)
         {
@@ -81,10 +82,40 @@ namespace Microsoft.DirectX.Direct3D
             return locked[level] = Lock(Pixels[level], typeLock, flags, ranks);
         }
 
+        /// <summary>Locks only rect of the level; its rows are copied out and written back on unlock.</summary>
+        public Array LockRectangle(Type typeLock, int level, Rectangle rect, LockFlags flags, params int[] ranks)
+        {
+            regions[level] = rect;
+            return locked[level] = Lock(Region(level, rect, null), typeLock, flags, ranks);
+        }
+
         public void UnlockRectangle(int level)
         {
-            Copy(Pixels[level], locked[level], false);
+            Rectangle rect;
+            if (regions.TryGetValue(level, out rect))
+            {
+                byte[] part = new byte[rect.Width * rect.Height * 4];
+                Copy(part, locked[level], false);
+                Region(level, rect, part);
+                regions.Remove(level);
+            }
+            else Copy(Pixels[level], locked[level], false);
             locked.Remove(level);
+        }
+
+        /// <summary>Reads rect of the level into a new buffer, or writes part into it when given.</summary>
+        private byte[] Region(int level, Rectangle rect, byte[] part)
+        {
+            int stride = Math.Max(1, Width >> level) * 4, row = rect.Width * 4;
+            bool read = part == null;
+            if (read) part = new byte[rect.Height * row];
+            for (int y = 0; y < rect.Height; y++)
+            {
+                int at = (rect.Y + y) * stride + rect.X * 4;
+                if (read) Buffer.BlockCopy(Pixels[level], at, part, y * row, row);
+                else Buffer.BlockCopy(part, y * row, Pixels[level], at, row);
+            }
+            return part;
         }
     }
 

@@ -53,13 +53,12 @@ Namespace IxneBex.GraphicsDX
             ' Locks level 0 and returns a Width x Height array. T must have the size of one pixel
             ' in the texture format, for example Integer for X8R8G8B8. Every lock must be followed
             ' by Unlock.
-            Return DirectCast(texture.LockRectangle(GetType(T), 0, LockFlags.None, New Integer() {rect.Width, rect.Height}), T(,))
+            Return DirectCast(texture.LockRectangle(GetType(T), 0, rect, LockFlags.None, New Integer() {rect.Width, rect.Height}), T(,))
         End Function
 
         Public Shared Function LockPixel(Of T As Structure)(ByVal texture As CubeTexture, ByVal rect As System.Drawing.Rectangle, ByVal face As CubeMapFace) As T(,)
-            ' With Discard the old contents of the face are not kept, so every pixel must be
-            ' written.
-            Return DirectCast(texture.LockRectangle(GetType(T), face, 0, LockFlags.Discard, New Integer() {rect.Width, rect.Height}), T(,))
+            ' The old contents of the face are kept while it is locked.
+            Return DirectCast(texture.LockRectangle(GetType(T), face, 0, LockFlags.None, New Integer() {rect.Width, rect.Height}), T(,))
         End Function
 
         'Come detto sopra i lock dei buffer devono essere 'rilasciati'
