@@ -22,7 +22,7 @@ namespace Microsoft.DirectX.Direct3D
     public enum TextureFilter { None = 0, Point = 1, Linear = 2 }
     public enum FogMode { None = 0, Exp = 1, Exp2 = 2, Linear = 3 }
     public enum LightType { Point = 1, Spot = 2, Directional = 3 }
-    [Flags] public enum VertexFormats { None = 0, Position = 2, Normal = 0x10 }
+    [Flags] public enum VertexFormats { None = 0, Position = 2, Normal = 0x10, Texture1 = 0x100 }
     public enum DeclarationType { Float2 = 1, Float3 = 2, Unused = 17 }
     public enum DeclarationMethod { Default = 0 }
     public enum DeclarationUsage { Position = 0, Normal = 3, TextureCoordinate = 5, Tangent = 6, BiNormal = 7 }

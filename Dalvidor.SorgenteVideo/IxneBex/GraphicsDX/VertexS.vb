@@ -18,7 +18,7 @@ Public Structure VertexS
 
 	Public Shared ReadOnly Property Format() As VertexFormats
 		Get
-			Return VertexFormats.Position Or VertexFormats.Normal
+			Return VertexFormats.Position Or VertexFormats.Normal Or VertexFormats.Texture1
 		End Get
 	End Property
 
