@@ -455,8 +455,10 @@ Public Class Playback
             Dim b(len - 1) As Byte
             Runtime.InteropServices.Marshal.Copy(avPacket.data, b, 0, b.Length)
             ' The queue keeps only the newest frame and drops any frame that was not read.
-            videoQueue.Clear()
-            videoQueue.Add(New VideoFrame(b, dwWidth, dwHeight, CurrentTime.ToFileTime, Guid.Empty, CurrentPosition))
+            SyncLock videoQueue
+                videoQueue.Clear()
+                videoQueue.Add(New VideoFrame(b, dwWidth, dwHeight, CurrentTime.ToFileTime, Guid.Empty, CurrentPosition))
+            End SyncLock
             waitNewFrame.Set()
 
         Catch ex As Exception
@@ -516,6 +518,7 @@ Public Class Playback
                 tmrRefreshPB.Stop()
                 tmrRefreshPB.Enabled = False
             End If
+            immInLettura.WaitOne()
             Try
                 If rgbFrame <> IntPtr.Zero Then
                     ffmpeg.av_free(rgbFrame)
@@ -539,6 +542,8 @@ Public Class Playback
             Catch
             End Try
             vBuffer = IntPtr.Zero
+            pbuf = IntPtr.Zero
+            immInLettura.Set()
 
 
 
@@ -569,9 +574,11 @@ Public Class Playback
                 waitNewFrame.Reset()
                 Try
 
-                    If videoQueue.Count > 0 Then
-                        getFrame = videoQueue(0)
-                    End If
+                    SyncLock videoQueue
+                        If videoQueue.Count > 0 Then
+                            getFrame = videoQueue(0)
+                        End If
+                    End SyncLock
                 Catch ex As Exception 'la classe VideoQueue è gia thread safe, ma se si distuggeg la camera durante la lettura lancia un'eccetzione
                 End Try
             End If
@@ -590,19 +597,18 @@ Public Class Playback
         Try
             If len > 0 AndAlso pbuf <> IntPtr.Zero Then
                 ' A new image is rendered only when there is no cache entry under this key and a
-                ' fresh frame is available. Otherwise the image already stored for this width is
+                ' fresh frame is available. Otherwise the image already stored for this size is
                 ' reused.
                 If HttpRuntime.Cache(id.ToString & size.Width) Is Nothing AndAlso immDispon Then
                 Else
-                    ' CurrImage is keyed by width alone, so two requested sizes with the same
-                    ' width share one entry.
-                    If CurrImage(size.Width) IsNot Nothing Then
+                    ' CurrImage is keyed by the requested size, so each size has its own entry.
+                    If CurrImage(size) IsNot Nothing Then
                         GoTo preparaOut
                     End If
                 End If
-                If CurrImage(size.Width) IsNot Nothing Then
-                    CurrImage(size.Width).Dispose()
-                    CurrImage(size.Width) = Nothing
+                If CurrImage(size) IsNot Nothing Then
+                    CurrImage(size).Dispose()
+                    CurrImage(size) = Nothing
                 End If
                 Dim velocitaStr As String = " "
                 If velocita <> 1 AndAlso velocita > 0 Then
@@ -626,12 +632,12 @@ Public Class Playback
                     immDispon = False
                     Try
 
-                        CurrImage(size.Width) = Utility.ResizeImageGDI(pbuf, New Size(dwWidth, dwHeight), size, t, Utility.GetResImageP(_playState.stato), IIf(DB.Imposta.isDebug, _fpath, String.Empty), dib, &HFFFFFF)
+                        CurrImage(size) = Utility.ResizeImageGDI(pbuf, New Size(dwWidth, dwHeight), size, t, Utility.GetResImageP(_playState.stato), IIf(DB.Imposta.isDebug, _fpath, String.Empty), dib, &HFFFFFF)
 
                     Catch ex As Exception
                         pbuf = IntPtr.Zero
                         ' A failed render stores a black image of the requested size.
-                        CurrImage(size.Width) = Utility.GetBmpBlack(size)
+                        CurrImage(size) = Utility.GetBmpBlack(size)
                     End Try
 
                     immInLettura.Set()
@@ -646,9 +652,9 @@ preparaOut:
 
                 ' A clone is returned so the caller owns its bitmap; the stored one is disposed
                 ' when the next image is rendered.
-                If CurrImage(size.Width) IsNot Nothing Then
+                If CurrImage(size) IsNot Nothing Then
                     'DT-475
-                    b = CType(CType(CurrImage(size.Width), Bitmap).Clone, Bitmap)
+                    b = CType(CType(CurrImage(size), Bitmap).Clone, Bitmap)
 
                 End If
             End If
@@ -1000,6 +1006,19 @@ preparaOut:
                 Disconnetti()
 
                 FreeResource()
+
+                If disposing Then
+                    For Each img As Object In CurrImage.Values
+                        If img IsNot Nothing Then
+                            CType(img, Bitmap).Dispose()
+                        End If
+                    Next
+                    CurrImage.Clear()
+                    tmrRefreshPB.Dispose()
+                    waitNewFrame.Close()
+                    immInLettura.Close()
+                    _inPlaying.Close()
+                End If
             Catch
             End Try
         End If
