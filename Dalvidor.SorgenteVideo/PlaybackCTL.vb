@@ -101,8 +101,8 @@ Public Class PlaybackCTL
                             Next
                         ElseIf value >= Me.CurrentPosition - 3 AndAlso value <= Me.CurrentPosition - 1 AndAlso Not Me.bplaying Then
                             SVGlobali.RemoteMediaFileProxy.GotoPosition(Me.mediaGuid, Math.Max(0, value - 3))
-                            ' When value is below 3, only the seek to 0 happens and nothing is
-                            ' decoded here.
+                            ' When value is below 3, the target frame is sought and decoded
+                            ' directly.
                             If value - 3 >= 0 Then
                                 Dim i As Integer = 0
                                 Do
@@ -112,6 +112,9 @@ Public Class PlaybackCTL
                                     Me.VideoUpdater(Me.CurrentPosition = value - 1)
                                     i += 1
                                 Loop Until Me.CurrentPosition = value Or i = 1000
+                            Else
+                                SVGlobali.RemoteMediaFileProxy.GotoPosition(Me.mediaGuid, value)
+                                Me.VideoUpdater()
                             End If
                         Else
                             SVGlobali.RemoteMediaFileProxy.GotoPosition(Me.mediaGuid, value)
@@ -547,60 +550,62 @@ Public Class PlaybackCTL
         End If
 
         Try
-            If Me.len > 0 AndAlso Me.pbuf <> IntPtr.Zero Then
-                ' The cache entry keyed by id and width limits how often one width is
-                ' re-rendered. While it lives, or until a new frame arrives, the stored bitmap
-                ' for that width is returned.
-                If HttpRuntime.Cache(Me.id.ToString & size.Width) Is Nothing AndAlso Me.immDispon Then
-                    ' immagine disponibile
-                ElseIf CurrImage.Item(size.Width) IsNot Nothing Then
-                    GoTo _ritorno
+            SyncLock Me.CurrImage
+                If Me.len > 0 AndAlso Me.pbuf <> IntPtr.Zero Then
+                    ' The cache entry keyed by id and width limits how often one width is
+                    ' re-rendered. While it lives, or until a new frame arrives, the stored bitmap
+                    ' for that size is returned.
+                    If HttpRuntime.Cache(Me.id.ToString & size.Width) Is Nothing AndAlso Me.immDispon Then
+                        ' immagine disponibile
+                    ElseIf CurrImage.Item(size) IsNot Nothing Then
+                        GoTo _ritorno
 
-                End If
+                    End If
 
-                ' Only one bitmap per width is kept; the old one is disposed before rendering.
-                If Me.CurrImage.Item(size.Width) IsNot Nothing Then
-                    Me.CurrImage.Item(size.Width).Dispose()
-                    Me.CurrImage.Item(size.Width) = Nothing
-                End If
+                    ' Only one bitmap per size is kept; the old one is disposed before rendering.
+                    If Me.CurrImage.Item(size) IsNot Nothing Then
+                        Me.CurrImage.Item(size).Dispose()
+                        Me.CurrImage.Item(size) = Nothing
+                    End If
 
 
-                Dim testoVelocita As String = " "
-                If Me.velocita <> 1 AndAlso Me.velocita > 0 Then
-                    If Me.velocita < 1 Then
-                        testoVelocita = " (X 1/" & CInt(1 / Me.velocita).ToString & ") "
-                    Else
-                        testoVelocita = " (X " & Me.velocita & ") "
+                    Dim testoVelocita As String = " "
+                    If Me.velocita <> 1 AndAlso Me.velocita > 0 Then
+                        If Me.velocita < 1 Then
+                            testoVelocita = " (X 1/" & CInt(1 / Me.velocita).ToString & ") "
+                        Else
+                            testoVelocita = " (X " & Me.velocita & ") "
+                        End If
+                    End If
+                    Dim tdata As String = String.Empty
+                    If Me._textEnable Then
+                        tdata = Me._testo & testoVelocita & IIf(Me.CurrentTime.Year > 1900, Me.CurrentTime.ToString("dd/MM/yyyy HH:mm:ss"), String.Empty)
+                    End If
+                    ' Serialises rendering between concurrent callers. If the wait times out, the
+                    ' entry stays Nothing and the caller gets the 320x240 black image.
+                    If Me.immInLettura.WaitOne(1000) Then
+                        Me.immDispon = False
+                        Try
+                            Me.CurrImage.Item(size) = Utility.ResizeImageGDI(Me.pbuf, New Size(CInt(Me.dwWidth), CInt(Me.dwHeight)), size, tdata, Utility.GetResImageP(Me._playState.stato), CStr(IIf(Imposta.isDebug, Me._fpath, String.Empty)), Me.dib, &HFFFFFF)
+                        Catch ex As Exception
+                            ' Clearing pbuf stops further render attempts until the next frame
+                            ' sets it again.
+                            Me.pbuf = IntPtr.Zero
+                            Me.CurrImage.Item(size) = Utility.GetBmpBlack(size)
+                        End Try
+                        Me.immInLettura.Set()
+                    End If
+                    ' Absolute expiry only (TimeSpan.Zero means no sliding), after the current
+                    ' adaptive interval of 150 to 350 ms.
+                    HttpRuntime.Cache.Insert(Me.id.ToString & size.Width, Me.id.ToString, Nothing, Now.AddMilliseconds(Me.GetMsFrameRate()), TimeSpan.Zero)
+_ritorno:
+                    If Me.CurrImage.Item(size) IsNot Nothing Then
+                        ' A clone is returned so the caller can dispose it without touching the
+                        ' cached bitmap.
+                        ret = CType(CType(Me.CurrImage.Item(size), Bitmap).Clone, Bitmap)
                     End If
                 End If
-                Dim tdata As String = String.Empty
-                If Me._textEnable Then
-                    tdata = Me._testo & testoVelocita & IIf(Me.CurrentTime.Year > 1900, Me.CurrentTime.ToString("dd/MM/yyyy HH:mm:ss"), String.Empty)
-                End If
-                ' Serialises rendering between concurrent callers. If the wait times out, the
-                ' entry stays Nothing and the caller gets the 320x240 black image.
-                If Me.immInLettura.WaitOne(1000) Then
-                    Me.immDispon = False
-                    Try
-                        Me.CurrImage.Item(size.Width) = Utility.ResizeImageGDI(Me.pbuf, New Size(CInt(Me.dwWidth), CInt(Me.dwHeight)), size, tdata, Utility.GetResImageP(Me._playState.stato), CStr(IIf(Imposta.isDebug, Me._fpath, String.Empty)), Me.dib, &HFFFFFF)
-                    Catch ex As Exception
-                        ' Clearing pbuf stops further render attempts until the next frame
-                        ' sets it again.
-                        Me.pbuf = IntPtr.Zero
-                        Me.CurrImage.Item(size.Width) = Utility.GetBmpBlack(size)
-                    End Try
-                    Me.immInLettura.Set()
-                End If
-                ' Absolute expiry only (TimeSpan.Zero means no sliding), after the current
-                ' adaptive interval of 150 to 350 ms.
-                HttpRuntime.Cache.Insert(Me.id.ToString & size.Width, Me.id.ToString, Nothing, Now.AddMilliseconds(Me.GetMsFrameRate()), TimeSpan.Zero)
-_ritorno:
-                If Me.CurrImage.Item(size.Width) IsNot Nothing Then
-                    ' A clone is returned so the caller can dispose it without touching the
-                    ' cached bitmap.
-                    ret = CType(CType(Me.CurrImage.Item(size.Width), Bitmap).Clone, Bitmap)
-                End If
-            End If
+            End SyncLock
         Catch ex As Exception
             RaiseEvent OnError(Me, New CamErrorEventArgs(ex, "Playback-LeggiImmagine()", 0))
         End Try
@@ -750,12 +755,12 @@ _ritorno:
         Try
             ' Only one player thread runs. bplaying is set before Start so the loop condition
             ' holds on entry.
+            Me.bplaying = True
             If Me.tPlayer Is Nothing OrElse Not Me.tPlayer.IsAlive Then
                 Me.tPlayer = New Thread(AddressOf Me.VideoUpdaterThread)
                 Me.tPlayer.Name = "SorgenteVideo-MediaFile-Player"
                 Me.tPlayer.IsBackground = True
                 Me.tPlayer.Priority = ThreadPriority.BelowNormal
-                Me.bplaying = True
                 Me.tPlayer.Start()
             End If
         Catch ex As Exception
@@ -798,14 +803,16 @@ _ritorno:
 
                         Try
                             ' A failed probe switches to restart mode. Once the proxy answers
-                            ' again, the file is reopened and the saved position sought, and
-                            ' this thread ends.
+                            ' again, the file is reopened if needed and the saved position
+                            ' sought; this thread ends only when a new media was opened.
                             SVGlobali.RemoteMediaFileProxy.TestConnection()
                             If Me.isInRestart Then
                                 Me.Play(Me._fpath, Me._recid)
                                 Me.CurrentPosition = Me._currentPosition
                                 Me.isInRestart = False
-                                Exit Sub
+                                If mguid <> Me.mediaGuid Then
+                                    Exit Sub
+                                End If
                             End If
                         Catch ex As Exception
                             Me.isInRestart = True
@@ -996,10 +1003,13 @@ _ritorno:
     ''' Runs on its own thread, so Stop does not wait up to 10 s for the player. It disposes the
     ''' media whose guid it was given, not the current one.
     ''' </summary>
+    Private playerChiusura As Hashtable = Hashtable.Synchronized(New Hashtable)
     Private Sub ChiudiTh(ByVal mguid As Guid)
         Try
-            If Me.tPlayer IsNot Nothing AndAlso Me.tPlayer.IsAlive Then
-                Me.tPlayer.Join(10000)
+            Dim player As Thread = CType(Me.playerChiusura(mguid), Thread)
+            Me.playerChiusura.Remove(mguid)
+            If player IsNot Nothing AndAlso player.IsAlive Then
+                player.Join(10000)
             End If
             If Not SVGlobali.RemoteMediaFileProxy Is Nothing Then
                 SVGlobali.RemoteMediaFileProxy.Dispose(mguid)
@@ -1021,6 +1031,7 @@ _ritorno:
                 th.Priority = ThreadPriority.BelowNormal
                 ' The old guid is handed to ChiudiTh before mediaGuid is cleared. Clearing it
                 ' also ends the player loop.
+                Me.playerChiusura(Me.mediaGuid) = Me.tPlayer
                 th.Start(Me.mediaGuid)
                 Me.mediaGuid = Guid.Empty
 
@@ -1110,6 +1121,14 @@ _ritorno:
                 Me.disposedValue = True
                 Me.Disconnetti()
                 Me.FreeResource()
+                SyncLock Me.CurrImage
+                    For Each b As Object In Me.CurrImage.Values
+                        If b IsNot Nothing Then
+                            DirectCast(b, IDisposable).Dispose()
+                        End If
+                    Next
+                    Me.CurrImage.Clear()
+                End SyncLock
             Catch ex As Exception
             End Try
         End If
