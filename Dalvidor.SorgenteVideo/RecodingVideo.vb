@@ -178,6 +178,10 @@ Public Class RecodingVideo
     Private Sub videoSource1_Stopped(ByVal sender As Object, ByVal e As EventArgs) Handles videoSource1.Stopped
         Try
             StopRec()
+            ' Waits for thRecF to close the writer before Disposing is raised.
+            If thRec IsNot Nothing AndAlso thRec.IsAlive Then
+                thRec.Join()
+            End If
             Me.Dispose()
         Catch ex As Exception
         End Try
@@ -218,6 +222,7 @@ Public Class RecodingVideo
                         dat = _begintime.AddMilliseconds(videoSource1.CurrentPosition * videoSource1.millisecondsPerFrame)
                     End Try
                     img = Utility.ResizeImageGDI(nFrame, dwWidth, dwHeight, _cameraname & " " & dat.ToString("dd/MM/yyyy HH:mm:ss"), Nothing, String.Empty, vbWhite)
+                    nFrame.Dispose()
                     RaiseEvent OnChangeState(Me, New RecodingEventArgs(_fname, videoSource1.CurrentPosition, videoSource1.LastPosition))
                 Catch ex As Exception
                     ' The gate is released on failure too. Otherwise later frames would be dropped
