@@ -16,9 +16,9 @@ Public Class SortedListEx
 
         MyBase.Add(key, value)
 
-        ' Records the key's sorted index at insertion time. Later insertions do not renumber
+        ' The new key takes the last position. Later insertions do not renumber
         ' earlier positions.
-        idxkeys.Item(MyBase.IndexOfKey(key)) = key
+        idxkeys.Item(Count - 1) = key
 
 
     End Sub
