@@ -210,31 +210,41 @@ Namespace TaoMediaPlayer
         Private Function ReadPacket() As Boolean
 
             Try
-                If disposedValue Then
-                    Return False
-                End If
-                Dim packet As FFmpeg.AVPacket
-                ' Native buffer that av_read_frame fills in place.
-                Dim pPacket = Allocate(Of FFmpeg.AVPacket)()
-                If (FFmpeg.av_read_frame(pFormatContext, pPacket) < 0) Then
-                    Return False
-                End If
-                If disposedValue Then
-                    Return False
-                End If
+                SyncLock locker
+                    If disposedValue Then
+                        Return False
+                    End If
+                    Dim packet As FFmpeg.AVPacket
+                    ' Native buffer that av_read_frame fills in place.
+                    Dim pPacket = Allocate(Of FFmpeg.AVPacket)()
+                    If (FFmpeg.av_read_frame(pFormatContext, pPacket) < 0) Then
+                        Marshal.FreeHGlobal(pPacket)
+                        Return False
+                    End If
+                    If disposedValue Then
+                        FFmpeg.av_free_packet(pPacket)
+                        Marshal.FreeHGlobal(pPacket)
+                        Return False
+                    End If
 
-                packet = PtrToStructure(Of FFmpeg.AVPacket)(pPacket)
-                ' Keeps the native packet pointer so SvuotaCoda can free it later.
-                packet.priv = pPacket
+                    packet = PtrToStructure(Of FFmpeg.AVPacket)(pPacket)
+                    ' Keeps the native packet pointer so SvuotaCoda can free it later.
+                    packet.priv = pPacket
 
-                If disposedValue Then
-                    Return False
-                End If
+                    If disposedValue Then
+                        FFmpeg.av_free_packet(pPacket)
+                        Marshal.FreeHGlobal(pPacket)
+                        Return False
+                    End If
 
-                If (m_hasVideo AndAlso packet.stream_index = videoStream.index) Then
-                    videoPacketQueue.Enqueue(packet)
-                End If
-                Return True
+                    If (m_hasVideo AndAlso packet.stream_index = videoStream.index) Then
+                        videoPacketQueue.Enqueue(packet)
+                    Else
+                        FFmpeg.av_free_packet(pPacket)
+                        Marshal.FreeHGlobal(pPacket)
+                    End If
+                    Return True
+                End SyncLock
 
             Catch ex As Exception
                 Return False
@@ -268,7 +278,9 @@ Namespace TaoMediaPlayer
                 For Each p In videoPacketQueue
                     Dim packet As FFmpeg.AVPacket = p
                     FFmpeg.av_free_packet(packet.priv)
+                    Marshal.FreeHGlobal(packet.priv)
                 Next
+                videoPacketQueue.Clear()
             Catch ex As Exception
 
             End Try
@@ -312,7 +324,9 @@ Namespace TaoMediaPlayer
                 ' Set before Chiudi so that ReadPacket and the constructor's checks stop as soon
                 ' as possible.
                 Me.disposedValue = True
-                Chiudi()
+                SyncLock locker
+                    Chiudi()
+                End SyncLock
             End If
             Me.disposedValue = True
         End Sub
