@@ -27,6 +27,7 @@ Public Class VerificaSpazioDisco
 
     Private Sub tCheck_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tCheck.Elapsed
         SyncLock obj
+            Dim prioritaPrecedente As ThreadPriority = Thread.CurrentThread.Priority
             Try
                 Thread.CurrentThread.Priority = ThreadPriority.Lowest
                 Thread.CurrentThread.IsBackground = True
@@ -104,8 +105,10 @@ Public Class VerificaSpazioDisco
                             ' soon as the threshold is met.
                             While dInfo.IsReady AndAlso dInfo.TotalFreeSpace() < _minSpace AndAlso filesFINAL.Count > 0
                                 Dim fileDaCancellare As FileInfo = CType(filesFINAL.GetByIndex(0), FileInfo)
+                                Dim eliminato As Boolean = False
                                 Try
                                     fileDaCancellare.Delete()
+                                    eliminato = True
                                     Thread.Sleep(30)
                                 Catch ex As Exception
                                     Globali.ShowInLog("tCheck_Elapsed(Salto per errore!)" & fileDaCancellare.FullName, ex, "Sistema", "VerificaSpazioDisco")
@@ -114,6 +117,7 @@ Public Class VerificaSpazioDisco
                                 ' The entry is dropped whether or not Delete succeeded, so an
                                 ' undeletable file cannot stall the loop.
                                 filesFINAL.RemoveAt(0)
+                                If Not eliminato Then Continue While
                                 Try
                                     RaiseEvent OnDelete(Me, New FileDelEventArgs(fileDaCancellare.FullName))
                                     Globali.ShowInLog("tCheck_Elapsed", _
@@ -154,6 +158,7 @@ Public Class VerificaSpazioDisco
                         For Each RsRecs As DataRowCollection In copiacancellazioni
                             For Each rw As DataRow In RsRecs
                                 fileDaCancellare = CNullS(rw("FILELOCATION"))
+                                Dim cancellato As Boolean = False
                                 Try
                                     ' A path that no longer exists is skipped silently, but
                                     ' OnDelete is still raised for it.
@@ -161,10 +166,12 @@ Public Class VerificaSpazioDisco
                                         IO.File.Delete(fileDaCancellare)
                                         Thread.Sleep(30)
                                     End If
+                                    cancellato = True
                                 Catch ex As Exception
                                     Globali.ShowInLog("tCheck_Elapsed(Salto per errore!) " & fileDaCancellare, ex, "Sistema", "VerificaSpazioDisco")
                                     RaiseEvent OnError(Me, New CamErrorEventArgs(ex, "tCheck_Elapsed(Salto per errore!)", 0))
                                 End Try
+                                If Not cancellato Then Continue For
 
                                 Try
                                     RaiseEvent OnDelete(Me, New FileDelEventArgs(fileDaCancellare))
@@ -183,6 +190,8 @@ Public Class VerificaSpazioDisco
             Catch ex As Exception
                 Globali.ShowInLog("tCheck_Elapsed(ERRORE!!!)", ex, "Sistema", "VerificaSpazioDisco")
                 RaiseEvent OnError(Me, New CamErrorEventArgs(ex, "tCheck_Elapsed", 0))
+            Finally
+                Thread.CurrentThread.Priority = prioritaPrecedente
             End Try
         End SyncLock
 
