@@ -269,7 +269,6 @@ Public Class Playback
 
 #End Region
 
-    'DT-343
     Public ReadOnly Property fileRec() As String Implements IPlayback.fileRec
         Get
             Return _fpath
@@ -378,7 +377,6 @@ Public Class Playback
                         ' pbuf is drawn again.
                         If immInLettura.WaitOne(1000) Then
                             Try
-                                'DT-343
                                 If vBuffer = IntPtr.Zero Then
 
                                     Try
@@ -653,7 +651,6 @@ preparaOut:
                 ' A clone is returned so the caller owns its bitmap; the stored one is disposed
                 ' when the next image is rendered.
                 If CurrImage(size) IsNot Nothing Then
-                    'DT-475
                     b = CType(CType(CurrImage(size), Bitmap).Clone, Bitmap)
 
                 End If
