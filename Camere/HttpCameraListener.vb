@@ -1185,7 +1185,6 @@ Partial Public Class HttpCameraListener
 					context.Response.OutputStream.Write(tmphead, 0, tmphead.Length)
 					context.Response.OutputStream.Write(myerrdata, 0, myerrdata.Length)
 				Catch ex As Exception
-					Connessioni.Remove(nconn)
 				End Try
 				Connessioni.Remove(nconn)
 				Exit Sub
@@ -1505,7 +1504,6 @@ Partial Public Class HttpCameraListener
 				Try
 					context.Response.OutputStream.Write(myerrdata, 0, myerrdata.Length)
 				Catch ex As Exception
-					Connessioni.Remove(nconn)
 				End Try
 				Connessioni.Remove(nconn)
 				Exit Sub

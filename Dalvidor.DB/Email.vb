@@ -60,22 +60,22 @@ Public Class Email
 
     ''' <summary>
     ''' Loads only while rw is Nothing. If the query returns no rows, rw stays Nothing and every
-    ''' call queries again.
+    ''' call queries again. Returns rw as read under the lock, so a Reset meanwhile cannot clear it
+    ''' for the caller.
     ''' </summary>
-    Private Shared Sub Init()
-        If rw Is Nothing Then
-            Dim ds As DataSet = EmailManager.Seleziona(1)
-            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then rw = ds.Tables(0).Rows(0)
-        End If
-    End Sub
+    Private Shared Function Init() As DataRow
+        SyncLock rwLock
+            If rw Is Nothing Then
+                Dim ds As DataSet = EmailManager.Seleziona(1)
+                If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then rw = ds.Tables(0).Rows(0)
+            End If
+            Return rw
+        End SyncLock
+    End Function
 
     Public Shared Function IsRequireAttach() As Boolean
         Try
-            Dim rw As DataRow
-            SyncLock rwLock
-                Init()
-                rw = Email.rw
-            End SyncLock
+            Dim rw As DataRow = Init()
             If Not rw Is Nothing Then
                 ' With OpzEventi = 20 (16+4), this returns True and AllarmeArea is also enabled.
                 ' This check ignores Abilitato.
@@ -93,11 +93,7 @@ Public Class Email
 
     Public Shared Function IsEmailEnabled() As Boolean
         Try
-            Dim rw As DataRow
-            SyncLock rwLock
-                Init()
-                rw = Email.rw
-            End SyncLock
+            Dim rw As DataRow = Init()
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     If Not String.IsNullOrEmpty(CNullS(rw("SMTP_Addr"))) Then
@@ -113,11 +109,7 @@ Public Class Email
 
     Public Shared Function IsEventEnabled(ByVal tipo As EventType) As Boolean
         Try
-            Dim rw As DataRow
-            SyncLock rwLock
-                Init()
-                rw = Email.rw
-            End SyncLock
+            Dim rw As DataRow = Init()
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     ' A combined tipo passes only if every one of its bits is set. NonSpecificato
@@ -163,11 +155,7 @@ Public Class Email
 
     Public Shared Function SpedisciEmail(ByVal oggetto As String, ByVal testo As String, ByVal tipo As EventType, Optional ByVal attachs As ArrayList = Nothing, Optional ByVal destinatario As String = Nothing) As Boolean
         Try
-            Dim rw As DataRow
-            SyncLock rwLock
-                Init()
-                rw = Email.rw
-            End SyncLock
+            Dim rw As DataRow = Init()
             If Not rw Is Nothing Then
                 If CNullB(rw("Abilitato")) Then
                     If (CNullI(rw("OpzEventi")) And tipo) = tipo Then
