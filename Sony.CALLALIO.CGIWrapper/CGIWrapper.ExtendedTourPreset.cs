@@ -1610,9 +1610,9 @@ using System.Runtime.InteropServices;
 			/// <param name="zoom_position">Zoom Position (mm) 215 or under</param>
 			/// <param name="focus_position">Focus Position (mm) 215 or under</param>
 			/// <returns>Error code</returns>
-			public static CALLALIO_ERROR GetMoveAbsolute(int Handle, double pan_position, double tilt_position, double zoom_position, double focus_position)
+			public static CALLALIO_ERROR GetMoveAbsolute(int Handle, ref double pan_position, ref double tilt_position, ref double zoom_position, ref double focus_position)
 			{
-				return helper.MapErrCode(Proxy.sncwGetMoveAbsolute(Handle, pan_position, tilt_position, zoom_position, focus_position));
+				return helper.MapErrCode(Proxy.sncwGetMoveAbsolute(Handle, ref pan_position, ref tilt_position, ref zoom_position, ref focus_position));
 			}
 		}
 	}

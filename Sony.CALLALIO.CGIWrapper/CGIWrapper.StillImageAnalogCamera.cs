@@ -10,9 +10,9 @@ namespace Sony.CALLALIO.CGIWrapper
         /// that call's result converted by MapErrCode. Check the returned CALLALIO_ERROR before reading
         /// any ref argument.
         /// </summary>
-        public static Sony.CALLALIO.CommonDef.CALLALIO_ERROR GetMoveAbsoluteEX(int Handle, uint id_Streaming, double pan_position, double tilt_position, double zoom_position, double focus_position)
+        public static Sony.CALLALIO.CommonDef.CALLALIO_ERROR GetMoveAbsoluteEX(int Handle, uint id_Streaming, ref double pan_position, ref double tilt_position, ref double zoom_position, ref double focus_position)
         {
-            return Sony.CALLALIO.CommonDef.helper.MapErrCode(Proxy.sncwGetMoveAbsoluteEx(Handle, id_Streaming, pan_position, tilt_position, zoom_position, focus_position));
+            return Sony.CALLALIO.CommonDef.helper.MapErrCode(Proxy.sncwGetMoveAbsoluteEx(Handle, id_Streaming, ref pan_position, ref tilt_position, ref zoom_position, ref focus_position));
         }
 
         public static Sony.CALLALIO.CommonDef.CALLALIO_ERROR SetEdgeStorageDeleteAll(int Handle)

@@ -1083,8 +1083,8 @@ namespace Sony.CALLALIO.CGIWrapper
 		[DllImport(Dll)] public static extern int sncwSupportTypesAlarmOutput(int Handle, ref uint val);
 		[DllImport(Dll)] public static extern int sncwSetAreaZoom(int Handle, IMAGE_CODEC_TYPE type, int x, int y, int width, int height);
 		[DllImport(Dll)] public static extern int sncwSetAreaZoomEx(int Handle, uint id_Streaming, int x, int y, int width, int height);
-		[DllImport(Dll)] public static extern int sncwGetMoveAbsolute(int Handle, double pan_position, double tilt_position, double zoom_position, double focus_position);
-		[DllImport(Dll)] public static extern int sncwGetMoveAbsoluteEx(int Handle, uint id_Streaming, double pan_position, double tilt_position, double zoom_position, double focus_position);
+		[DllImport(Dll)] public static extern int sncwGetMoveAbsolute(int Handle, ref double pan_position, ref double tilt_position, ref double zoom_position, ref double focus_position);
+		[DllImport(Dll)] public static extern int sncwGetMoveAbsoluteEx(int Handle, uint id_Streaming, ref double pan_position, ref double tilt_position, ref double zoom_position, ref double focus_position);
 		[DllImport(Dll)] public static extern int sncwSetEdgeStorageDeleteAll(int Handle);
 		[DllImport(Dll)] public static extern int sncwGetOneShotImage(int Handle, ref byte[] buf, int bufLen, ref int outLen);
 		[DllImport(Dll)] public static extern int sncwGetPowerControl(int Handle, ref bool val);
