@@ -33,7 +33,7 @@ namespace Sony.CALLALIO.Core
     //    [out] : Ignore or not
     //    true: ignore, false: not ignore, then terminate authentication immediately
 
-    public delegate int CLIENT_CERT_CALLBACK(ref ClientCertCallbackData data, int array_size, IntPtr param);
+    public delegate int CLIENT_CERT_CALLBACK([In, Out, MarshalAs(UnmanagedType.LPArray, SizeParamIndex = 1)] ClientCertCallbackData[] data, int array_size, IntPtr param);
     // data[out] : Array of certificate data with private key.
     // array_size[in] : The size of the array. If the array is not enough to store the data, copy what you can and return the actual size.
     // param[in] : SnccSetSSLInfo(): ClientAuthProfile.ClientCertCallback @ref CLIENT_CERT_CALLBACK
