@@ -14,6 +14,10 @@ Namespace IxneBex.GraphicsDX
         ''' ChangeFullscreen, so any field set here carries over into every later reset.
         ''' </summary>
         Private setting As PresentParameters
+        ''' <summary>
+        ''' The transforms last set, kept here because a pure device keeps no copies to read back.
+        ''' </summary>
+        Private myWorld, myWorld1, myWorld2, myWorld3, myView, myProjection As Matrix
 
         'questa proprieta' espone il Device interno
         Public ReadOnly Property device() As Device
@@ -142,17 +146,21 @@ Namespace IxneBex.GraphicsDX
             'abilitazione ciclo ZBuffer
             myDevice.RenderState.ZBufferEnable = True
             'matrice per le trasformazioni del mondo
-            myDevice.Transform.World = Matrix.Identity
+            Me.World = Matrix.Identity
+            ' After creation or a reset the device has identity for the blend matrices too.
+            myWorld1 = Matrix.Identity
+            myWorld2 = Matrix.Identity
+            myWorld3 = Matrix.Identity
 
             'Creiamo camera posizionata frontalmente,taget sul punto 0,0,0 la telecamera gira sull'asse Y
-            myDevice.Transform.View = Matrix.LookAtLH(New Vector3(0.0F, 0.0F, -30.0F), New Vector3(0.0F, 0.0F, 0.0F), New Vector3(0.0F, 1.0F, 0.0F))
+            Me.View = Matrix.LookAtLH(New Vector3(0.0F, 0.0F, -30.0F), New Vector3(0.0F, 0.0F, 0.0F), New Vector3(0.0F, 1.0F, 0.0F))
 
             'matrice per la proiezione prospettica,ora comunichiamo al device le dimensioni del frustum,viene impostato : 
             'angolo di visualizzazione della fotocamera 60 gradi
             'ratio tra larghezza e altezza 4/3=1.3333 ma si utilizza 1.0f
             'distanza oggetti NEARPLANE vicinissimi 1
             'distanza oggetti FARPLANE piu lontani 1000
-            myDevice.Transform.Projection = Matrix.PerspectiveFovLH( _
+            Me.Projection = Matrix.PerspectiveFovLH( _
                 CType(System.Math.PI * 60.0F / 180.0F, Single), 1.0F, 1.0F, 1000.0F)
 
             'Settaggi per il filtraggio delle texture
@@ -313,11 +321,11 @@ Namespace IxneBex.GraphicsDX
         ' matrici riferite sempre al device
         Public Property World() As Matrix
             Get
-                ' The getter reads the matrix back from the device on every call; nothing is
-                ' cached in this class.
-                Return myDevice.Transform.World
+                ' The getter returns the copy kept in this class, not a read from the device.
+                Return myWorld
             End Get
             Set(ByVal Value As Matrix)
+                myWorld = Value
                 myDevice.Transform.World = Value
             End Set
         End Property
@@ -328,27 +336,30 @@ Namespace IxneBex.GraphicsDX
         ''' </summary>
         Public Property World1() As Matrix
             Get
-                Return myDevice.Transform.World1
+                Return myWorld1
             End Get
             Set(ByVal Value As Matrix)
+                myWorld1 = Value
                 myDevice.Transform.World1 = Value
             End Set
         End Property
 
         Public Property World2() As Matrix
             Get
-                Return myDevice.Transform.World2
+                Return myWorld2
             End Get
             Set(ByVal Value As Matrix)
+                myWorld2 = Value
                 myDevice.Transform.World2 = Value
             End Set
         End Property
 
         Public Property World3() As Matrix
             Get
-                Return myDevice.Transform.World3
+                Return myWorld3
             End Get
             Set(ByVal Value As Matrix)
+                myWorld3 = Value
                 myDevice.Transform.World3 = Value
             End Set
         End Property
@@ -357,18 +368,20 @@ Namespace IxneBex.GraphicsDX
 
         Public Property View() As Matrix
             Get
-                Return myDevice.Transform.View
+                Return myView
             End Get
             Set(ByVal Value As Matrix)
+                myView = Value
                 myDevice.Transform.View = Value
             End Set
         End Property
 
         Public Property Projection() As Matrix
             Get
-                Return myDevice.Transform.Projection
+                Return myProjection
             End Get
             Set(ByVal Value As Matrix)
+                myProjection = Value
                 myDevice.Transform.Projection = Value
             End Set
         End Property
@@ -377,13 +390,13 @@ Namespace IxneBex.GraphicsDX
         Public Sub SetView(ByVal cameraPosition As Vector3, ByVal cameraTarget As Vector3, ByVal cameraUp As Vector3)
             ' Left-handed, so +Z points into the screen. The default camera at z = -30 looks
             ' toward +Z at the origin.
-            myDevice.Transform.View = Matrix.LookAtLH(cameraPosition, cameraTarget, cameraUp)
+            Me.View = Matrix.LookAtLH(cameraPosition, cameraTarget, cameraUp)
         End Sub
 
         Public Sub SetProjection(ByVal fov As Single, ByVal ratio As Single, ByVal nearPlane As Single, ByVal farPlane As Single)
             ' fov is in radians, not degrees: 60 degrees is PI * 60 / 180 ≈ 1.047. ratio is width
             ' over height, for example 800 x 600 gives 1.333. nearPlane must be greater than 0.
-            myDevice.Transform.Projection = Matrix.PerspectiveFovLH(fov, ratio, nearPlane, farPlane)
+            Me.Projection = Matrix.PerspectiveFovLH(fov, ratio, nearPlane, farPlane)
         End Sub
 
         Protected Overrides Sub Finalize()
