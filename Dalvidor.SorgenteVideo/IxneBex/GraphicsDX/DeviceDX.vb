@@ -201,15 +201,14 @@ Namespace IxneBex.GraphicsDX
 
         'Metodi per il cambiamento delle impostazioni del backbuffer********************************************************
         Public Sub ChangeFullscreen(ByVal width As Integer, ByVal height As Integer)
-            ' Rewrites every field the fullscreen constructors set, except MultiSample, so a
-            ' sample type chosen earlier stays in effect.
+            ' Rewrites every field the fullscreen constructors set, except MultiSample and the
+            ' depth format, so a sample type and a stencil buffer chosen earlier stay in effect.
             setting.BackBufferCount = 1
             setting.Windowed = False
             setting.BackBufferHeight = height
             setting.BackBufferWidth = width
             setting.BackBufferFormat = Format.X8R8G8B8
             setting.EnableAutoDepthStencil = True
-            setting.AutoDepthStencilFormat = DepthFormat.D16
             setting.PresentationInterval = PresentInterval.Immediate
             setting.SwapEffect = SwapEffect.Discard
             myDevice.Reset(New PresentParameters() {setting})
@@ -223,7 +222,6 @@ Namespace IxneBex.GraphicsDX
             setting.BackBufferWidth = width
             setting.BackBufferFormat = Format.X8R8G8B8
             setting.EnableAutoDepthStencil = True
-            setting.AutoDepthStencilFormat = DepthFormat.D16
             setting.PresentationInterval = PresentInterval.Immediate
             setting.SwapEffect = SwapEffect.Discard
             setting.MultiSample = sample
