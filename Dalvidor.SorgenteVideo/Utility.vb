@@ -250,7 +250,7 @@ Public Class Utility
                         Dim hf As IntPtr = fnt.ToHfont
                         GDI.SetBkMode(hdc, GDIcons.TRANSPARENT)
                         GDI.SetTextColor(hdc, 0)
-                        GDI.SelectObject(hdc, hf)
+                        Dim oldF As IntPtr = GDI.SelectObject(hdc, hf)
                         ' Outline: four black copies offset one pixel left, right, down and up
                         ' around x=2, then the caption is drawn again in txtColor on top, so the
                         ' black must come first. For a 240-high frame and an 11 px font, the
@@ -291,7 +291,8 @@ Public Class Utility
                         End If
 
                         ' The HFONT from ToHfont is not freed when the Font is disposed, so it is
-                        ' deleted here explicitly.
+                        ' deleted here explicitly, once the DC's previous font is selected back.
+                        GDI.SelectObject(hdc, oldF)
                         GDI.DeleteObject(hf)
                     End Using
 
@@ -381,7 +382,7 @@ Public Class Utility
                         Dim hf As IntPtr = fnt.ToHfont
                         GDI.SetBkMode(hdc, GDIcons.TRANSPARENT)
                         GDI.SetTextColor(hdc, 0)
-                        GDI.SelectObject(hdc, hf)
+                        Dim oldF As IntPtr = GDI.SelectObject(hdc, hf)
                         GDI.TextOut(hdc, 1, height - fntHeigth - (4), text, text.Length)
                         GDI.TextOut(hdc, 3, height - fntHeigth - (4), text, text.Length)
                         GDI.TextOut(hdc, 2, height - fntHeigth - (3), text, text.Length)
@@ -411,6 +412,7 @@ Public Class Utility
                             GDI.TextOut(hdc, 2, 2, CType(topLinfo, strTesto).testo, CType(topLinfo, strTesto).testo.Length)
                         End If
 
+                        GDI.SelectObject(hdc, oldF)
                         GDI.DeleteObject(hf)
                     End Using
 
@@ -484,7 +486,7 @@ Public Class Utility
                             Dim hf As IntPtr = Fnt.ToHfont
                             GDI.SetBkMode(hdc, GDIcons.TRANSPARENT)
                             GDI.SetTextColor(hdc, 0)
-                            GDI.SelectObject(hdc, hf)
+                            Dim oldF As IntPtr = GDI.SelectObject(hdc, hf)
 
                             ' This offset differs from ResizeImageGDI: y = destSize.Height -
                             ' (fntHeigth - 4), so a 240-high area with an 11 px font gives 233.
@@ -510,6 +512,7 @@ Public Class Utility
                                 GDI.SetTextColor(hdc, CType(topLinfo, strTesto).colore)
                                 GDI.TextOut(hdc, 2, 2, CType(topLinfo, strTesto).testo, CType(topLinfo, strTesto).testo.Length)
                             End If
+                            GDI.SelectObject(hdc, oldF)
                             GDI.DeleteObject(hf)
                         End Using
 

@@ -195,7 +195,8 @@ Public Class GDI
     End Function
 
     ''' <summary>
-    ''' Into a memory DC goes a bitmap, into a device DC a font. Returns the object it replaces.
+    ''' Into a memory DC goes a bitmap, into a device DC a font (none for a zero handle, as a new DC had).
+    ''' Returns the object it replaces.
     ''' </summary>
     Public Shared Function SelectObject(ByVal hdc As IntPtr, ByVal h As IntPtr) As IntPtr
         SyncLock memDC
@@ -207,7 +208,7 @@ Public Class GDI
             End If
         End SyncLock
         SyncLock Testo
-            If Not fonts.ContainsKey(h) Then
+            If h <> IntPtr.Zero AndAlso Not fonts.ContainsKey(h) Then
                 Dim famiglia As IntPtr, dimensione As Single, stile, unita As Integer
                 Dim nome As New Text.StringBuilder(32)
                 GdipGetFamily(h, famiglia)
